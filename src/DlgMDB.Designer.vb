@@ -1,0 +1,209 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class DlgMDB
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
+        Me.OK_Button = New System.Windows.Forms.Button()
+        Me.Cancel_Button = New System.Windows.Forms.Button()
+        Me.txtMDBHeslo = New System.Windows.Forms.TextBox()
+        Me.lblMDBHeslo = New System.Windows.Forms.Label()
+        Me.txtMDBJmeno = New System.Windows.Forms.TextBox()
+        Me.lblMDBJmeno = New System.Windows.Forms.Label()
+        Me.btnSelMDWSaveFolder = New System.Windows.Forms.Button()
+        Me.txtMDWSaveFolder = New System.Windows.Forms.TextBox()
+        Me.lblMDWFoler = New System.Windows.Forms.Label()
+        Me.btnSelMDBSaveFolder = New System.Windows.Forms.Button()
+        Me.txtMDBSaveFolder = New System.Windows.Forms.TextBox()
+        Me.lblMDBFoler = New System.Windows.Forms.Label()
+        Me.OpenFileDialog = New System.Windows.Forms.OpenFileDialog()
+        Me.TableLayoutPanel1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'TableLayoutPanel1
+        '
+        Me.TableLayoutPanel1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.TableLayoutPanel1.ColumnCount = 2
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.Controls.Add(Me.OK_Button, 0, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.Cancel_Button, 1, 0)
+        Me.TableLayoutPanel1.Location = New System.Drawing.Point(252, 274)
+        Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
+        Me.TableLayoutPanel1.RowCount = 1
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.Size = New System.Drawing.Size(146, 29)
+        Me.TableLayoutPanel1.TabIndex = 0
+        '
+        'OK_Button
+        '
+        Me.OK_Button.Anchor = System.Windows.Forms.AnchorStyles.None
+        Me.OK_Button.Location = New System.Drawing.Point(3, 3)
+        Me.OK_Button.Name = "OK_Button"
+        Me.OK_Button.Size = New System.Drawing.Size(67, 23)
+        Me.OK_Button.TabIndex = 0
+        Me.OK_Button.Text = "OK"
+        '
+        'Cancel_Button
+        '
+        Me.Cancel_Button.Anchor = System.Windows.Forms.AnchorStyles.None
+        Me.Cancel_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Cancel_Button.Location = New System.Drawing.Point(76, 3)
+        Me.Cancel_Button.Name = "Cancel_Button"
+        Me.Cancel_Button.Size = New System.Drawing.Size(67, 23)
+        Me.Cancel_Button.TabIndex = 1
+        Me.Cancel_Button.Text = "Storno"
+        '
+        'txtMDBHeslo
+        '
+        Me.txtMDBHeslo.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
+        Me.txtMDBHeslo.Location = New System.Drawing.Point(12, 142)
+        Me.txtMDBHeslo.Name = "txtMDBHeslo"
+        Me.txtMDBHeslo.PasswordChar = Global.Microsoft.VisualBasic.ChrW(8226)
+        Me.txtMDBHeslo.Size = New System.Drawing.Size(100, 20)
+        Me.txtMDBHeslo.TabIndex = 31
+        '
+        'lblMDBHeslo
+        '
+        Me.lblMDBHeslo.AutoSize = True
+        Me.lblMDBHeslo.Location = New System.Drawing.Point(12, 126)
+        Me.lblMDBHeslo.Name = "lblMDBHeslo"
+        Me.lblMDBHeslo.Size = New System.Drawing.Size(37, 13)
+        Me.lblMDBHeslo.TabIndex = 30
+        Me.lblMDBHeslo.Text = "Heslo:"
+        '
+        'txtMDBJmeno
+        '
+        Me.txtMDBJmeno.Location = New System.Drawing.Point(12, 103)
+        Me.txtMDBJmeno.Name = "txtMDBJmeno"
+        Me.txtMDBJmeno.Size = New System.Drawing.Size(100, 20)
+        Me.txtMDBJmeno.TabIndex = 29
+        '
+        'lblMDBJmeno
+        '
+        Me.lblMDBJmeno.AutoSize = True
+        Me.lblMDBJmeno.Location = New System.Drawing.Point(12, 87)
+        Me.lblMDBJmeno.Name = "lblMDBJmeno"
+        Me.lblMDBJmeno.Size = New System.Drawing.Size(41, 13)
+        Me.lblMDBJmeno.TabIndex = 28
+        Me.lblMDBJmeno.Text = "Jméno:"
+        '
+        'btnSelMDWSaveFolder
+        '
+        Me.btnSelMDWSaveFolder.Location = New System.Drawing.Point(371, 61)
+        Me.btnSelMDWSaveFolder.Name = "btnSelMDWSaveFolder"
+        Me.btnSelMDWSaveFolder.Size = New System.Drawing.Size(26, 23)
+        Me.btnSelMDWSaveFolder.TabIndex = 27
+        Me.btnSelMDWSaveFolder.Text = "..."
+        Me.btnSelMDWSaveFolder.UseVisualStyleBackColor = True
+        '
+        'txtMDWSaveFolder
+        '
+        Me.txtMDWSaveFolder.Location = New System.Drawing.Point(12, 64)
+        Me.txtMDWSaveFolder.Name = "txtMDWSaveFolder"
+        Me.txtMDWSaveFolder.Size = New System.Drawing.Size(353, 20)
+        Me.txtMDWSaveFolder.TabIndex = 26
+        '
+        'lblMDWFoler
+        '
+        Me.lblMDWFoler.AutoSize = True
+        Me.lblMDWFoler.Location = New System.Drawing.Point(12, 48)
+        Me.lblMDWFoler.Name = "lblMDWFoler"
+        Me.lblMDWFoler.Size = New System.Drawing.Size(181, 13)
+        Me.lblMDWFoler.TabIndex = 25
+        Me.lblMDWFoler.Text = "Informační soubor pracovní skupiny:"
+        '
+        'btnSelMDBSaveFolder
+        '
+        Me.btnSelMDBSaveFolder.Location = New System.Drawing.Point(371, 22)
+        Me.btnSelMDBSaveFolder.Name = "btnSelMDBSaveFolder"
+        Me.btnSelMDBSaveFolder.Size = New System.Drawing.Size(26, 23)
+        Me.btnSelMDBSaveFolder.TabIndex = 24
+        Me.btnSelMDBSaveFolder.Text = "..."
+        Me.btnSelMDBSaveFolder.UseVisualStyleBackColor = True
+        '
+        'txtMDBSaveFolder
+        '
+        Me.txtMDBSaveFolder.Location = New System.Drawing.Point(12, 25)
+        Me.txtMDBSaveFolder.Name = "txtMDBSaveFolder"
+        Me.txtMDBSaveFolder.Size = New System.Drawing.Size(353, 20)
+        Me.txtMDBSaveFolder.TabIndex = 23
+        '
+        'lblMDBFoler
+        '
+        Me.lblMDBFoler.AutoSize = True
+        Me.lblMDBFoler.Location = New System.Drawing.Point(12, 9)
+        Me.lblMDBFoler.Name = "lblMDBFoler"
+        Me.lblMDBFoler.Size = New System.Drawing.Size(56, 13)
+        Me.lblMDBFoler.TabIndex = 22
+        Me.lblMDBFoler.Text = "Databáze:"
+        '
+        'OpenFileDialog
+        '
+        Me.OpenFileDialog.FileName = "OpenFileDialog1"
+        '
+        'DlgMDB
+        '
+        Me.AcceptButton = Me.OK_Button
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.CancelButton = Me.Cancel_Button
+        Me.ClientSize = New System.Drawing.Size(410, 315)
+        Me.Controls.Add(Me.txtMDBHeslo)
+        Me.Controls.Add(Me.lblMDBHeslo)
+        Me.Controls.Add(Me.txtMDBJmeno)
+        Me.Controls.Add(Me.lblMDBJmeno)
+        Me.Controls.Add(Me.btnSelMDWSaveFolder)
+        Me.Controls.Add(Me.txtMDWSaveFolder)
+        Me.Controls.Add(Me.lblMDWFoler)
+        Me.Controls.Add(Me.btnSelMDBSaveFolder)
+        Me.Controls.Add(Me.txtMDBSaveFolder)
+        Me.Controls.Add(Me.lblMDBFoler)
+        Me.Controls.Add(Me.TableLayoutPanel1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "DlgMDB"
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Databáze Microsoft Access"
+        Me.TableLayoutPanel1.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents OK_Button As System.Windows.Forms.Button
+    Friend WithEvents Cancel_Button As System.Windows.Forms.Button
+    Friend WithEvents txtMDBHeslo As System.Windows.Forms.TextBox
+    Friend WithEvents lblMDBHeslo As System.Windows.Forms.Label
+    Friend WithEvents txtMDBJmeno As System.Windows.Forms.TextBox
+    Friend WithEvents lblMDBJmeno As System.Windows.Forms.Label
+    Friend WithEvents btnSelMDWSaveFolder As System.Windows.Forms.Button
+    Friend WithEvents txtMDWSaveFolder As System.Windows.Forms.TextBox
+    Friend WithEvents lblMDWFoler As System.Windows.Forms.Label
+    Friend WithEvents btnSelMDBSaveFolder As System.Windows.Forms.Button
+    Friend WithEvents txtMDBSaveFolder As System.Windows.Forms.TextBox
+    Friend WithEvents lblMDBFoler As System.Windows.Forms.Label
+    Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
+
+End Class
