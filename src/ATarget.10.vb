@@ -160,7 +160,7 @@ Partial Public Class ATarget
     ''' </summary>
     Private Sub KresliTercTisk(ByVal e As Graphics, ByVal img_name As String, ByVal startx As Integer, ByVal starty As Integer, ByVal sirka_terce As Integer, ByVal vyska_terce As Integer)
         Try
-            Dim terc As System.Drawing.Image = System.Drawing.Image.FromFile(img_name)
+            Dim terc As System.Drawing.Image = System.Drawing.Image.FromFile(img_name.Replace("\"c, IO.Path.DirectorySeparatorChar))
             e.DrawImage(terc, startx, starty, sirka_terce, vyska_terce)
         Catch ex As Exception
             MessageBox.Show(LNG.LoadString("txtPrintTargetErr", "Chyba při tisku terče!", LANG_ID) & vbNewLine & vbNewLine & ex.Message.ToString, LNG.LoadString("ATarget", "ATarget", LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Hand)
@@ -210,6 +210,24 @@ Partial Public Class ATarget
         End Sub
 
     End Class
+
+    ''' <summary>
+    ''' Values of Prehodit_Soradnice_Terce: hits as stored, both axes mirrored, X only, Y only.
+    ''' </summary>
+    Public Enum ConstPrehodit_Soradnice_Terce
+        Puvodni = 0
+        X_Y = 1
+        X = 2
+        Y = 3
+    End Enum
+
+    ''' <summary>
+    ''' Values of ZasahNezasahZTerce: hit or miss judged from the rings, or taken from the target.
+    ''' </summary>
+    Public Enum ConstZasahNezasahZTerce
+        Zasah = 0
+        NeZasah = 1
+    End Enum
 
     ''' <summary>
     ''' Any earlier DocumentPrinter is dropped before a new one is built for printdoc, so the field

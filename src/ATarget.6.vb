@@ -23,9 +23,6 @@ Partial Public Class ATarget
         End Try
     End Function
 
-    <System.Runtime.InteropServices.DllImport("Aptarget.dll", EntryPoint:="FlushLog")> Public Shared Function FlushLog(ByVal diagnostika As Integer, ByVal jmenolog As Char()) As Integer
-    End Function
-
     ''' <summary>
     ''' Moves the shot one pixel at a time until its score reaches cilBody. A positive posun steps x
     ''' toward the centre, then y toward the centre; any other value steps outward. The quadrant is

@@ -325,7 +325,7 @@ Partial Public Class ATarget
             If Not IsNothing(obj.Image) Then
                 obj.Image = Nothing
             End If
-            obj.Image = Image.FromFile(strimg)
+            obj.Image = Image.FromFile(strimg.Replace("\"c, IO.Path.DirectorySeparatorChar))
             obj.SizeMode = PictureBoxSizeMode.StretchImage
         Catch ex As OutOfMemoryException
             ' Soubor nema podporovany obrazkovy format. 

@@ -1379,7 +1379,7 @@ dalsikolo:
                         ' In a text database TImage holds a file name relative to the database
                         ' folder. A failed image load shows a message, and the remaining settings
                         ' are still read.
-                        pbTarget.Image = Image.FromFile(Path.GetDirectoryName(SAVE_DB_FILE) & "\" & TabOment_Zaznam1("TImage"))
+                        pbTarget.Image = Image.FromFile((Path.GetDirectoryName(SAVE_DB_FILE) & "\" & TabOment_Zaznam1("TImage")).Replace("\"c, Path.DirectorySeparatorChar))
                     Catch ex As Exception
                         MsgBox("Error in configuration: " & ex.Message.ToString, MsgBoxStyle.Critical, "ATarget ERROR!")
                     End Try

@@ -10,7 +10,7 @@ Partial Public Class DlgVolby
     ''' </summary>
     Private Function ValidateNumber(ByVal txt As String, ByRef dval As Double) As Boolean
         If (txt.Length = 0) Then
-            Throw New Exception(LNG.LoadString("NumMissing", "Musíte zadat číslo!", LANG_ID))
+            Throw New Exception(MainForm.LNG.LoadString("NumMissing", "Musíte zadat číslo!", MainForm.LANG_ID))
         End If
 
         Try
@@ -18,11 +18,11 @@ Partial Public Class DlgVolby
             ' all fail. Example: "12.5" parses as 12.5 under en-US. "12,5" fails there and parses
             ' as 12.5 under cs-CZ. "-3" fails under both.
             If Not (Double.TryParse(txt, Globalization.NumberStyles.AllowDecimalPoint, New Globalization.CultureInfo("en-US"), dval)) AndAlso Not (Double.TryParse(txt, Globalization.NumberStyles.AllowDecimalPoint, New Globalization.CultureInfo("cs-CZ"), dval)) Then
-                Throw New Exception(LNG.LoadString("NumWrongFormat", "Číslo nemá správný formát!", LANG_ID))
+                Throw New Exception(MainForm.LNG.LoadString("NumWrongFormat", "Číslo nemá správný formát!", MainForm.LANG_ID))
             End If
             Return True
         Catch ex As Exception
-            Throw New Exception(LNG.LoadString("NumWrongFormat", "Číslo nemá správný formát!", LANG_ID) + " '" + ex.Message + "'")
+            Throw New Exception(MainForm.LNG.LoadString("NumWrongFormat", "Číslo nemá správný formát!", MainForm.LANG_ID) + " '" + ex.Message + "'")
         End Try
 
     End Function
@@ -37,11 +37,11 @@ Partial Public Class DlgVolby
             Dim ipStr As String = txt
             Dim ipOut As System.Net.IPAddress = Nothing
             If Not (System.Net.IPAddress.TryParse(ipStr, ipOut)) Then
-                Throw New Exception(LNG.LoadString("IPWrongFormat", "IP adresa nemá správný formát!", LANG_ID))
+                Throw New Exception(MainForm.LNG.LoadString("IPWrongFormat", "IP adresa nemá správný formát!", MainForm.LANG_ID))
             End If
             Return True
         Catch ex As Exception
-            Throw New Exception(LNG.LoadString("IPWrongFormat", "IP adresa nemá správný formát!", LANG_ID) + " '" + ex.Message + "'")
+            Throw New Exception(MainForm.LNG.LoadString("IPWrongFormat", "IP adresa nemá správný formát!", MainForm.LANG_ID) + " '" + ex.Message + "'")
         End Try
     End Function
 
@@ -240,9 +240,9 @@ Partial Public Class DlgVolby
 
 
             ' Ukládání dat...
-            cbUkladat.Items.Add(LNG.LoadString("txtSaveNone", "neukládat", LANG_ID))
-            cbUkladat.Items.Add(LNG.LoadString("txtSaveMDB", "MDB databáze", LANG_ID))
-            cbUkladat.Items.Add(LNG.LoadString("txtSaveTXT", "TXT databáze", LANG_ID))
+            cbUkladat.Items.Add(MainForm.LNG.LoadString("txtSaveNone", "neukládat", MainForm.LANG_ID))
+            cbUkladat.Items.Add(MainForm.LNG.LoadString("txtSaveMDB", "MDB databáze", MainForm.LANG_ID))
+            cbUkladat.Items.Add(MainForm.LNG.LoadString("txtSaveTXT", "TXT databáze", MainForm.LANG_ID))
             cbUkladat.SelectedIndex = 0
 
             If MainForm.UkladatMDBData = 1 Then
@@ -308,7 +308,7 @@ Partial Public Class DlgVolby
                     ' The comparison ignores case. The index is valid for cbTarget because
                     ' NactiNazvyTercu fills the combo from NAZVY_TERCU, in the same order as
                     ' SOUBORY_TERCU. If nothing matches, no target is selected.
-                    If (TercFile.ToUpper() = SOUBORY_TERCU(i).ToUpper()) Then
+                    If (MainForm.TercFile.ToUpper() = SOUBORY_TERCU(i).ToUpper()) Then
                         cbTarget.SelectedIndex = i
                         Exit For
                     End If
@@ -316,19 +316,19 @@ Partial Public Class DlgVolby
             End If
 
             ' Jazyk
-            If Not IsNothing(LNG.LANG) Then
+            If Not IsNothing(MainForm.LNG.LANG) Then
 
                 ' Element 0 of langstring is skipped, so combo index = LANG_ID - 1. LANG_ID 0
                 ' leaves no language selected.
-                For i = 1 To LNG.LANG(0).langstring.Length - 1
-                    cbLanguage.Items.Add(LNG.LANG(0).langstring(i).ToString())
+                For i = 1 To MainForm.LNG.LANG(0).langstring.Length - 1
+                    cbLanguage.Items.Add(MainForm.LNG.LANG(0).langstring(i).ToString())
                 Next
 
-                If LANG_ID > 0 Then
-                    cbLanguage.SelectedIndex = LANG_ID - 1
+                If MainForm.LANG_ID > 0 Then
+                    cbLanguage.SelectedIndex = MainForm.LANG_ID - 1
                 End If
 
-                LNG.LoadResStrings(Me, LANG_ID)
+                MainForm.LNG.LoadResStrings(Me, MainForm.LANG_ID)
 
 
             End If
@@ -405,7 +405,7 @@ Partial Public Class DlgVolby
             numTimeServerRef.Value = MainForm.TimeSynchEvery
 
         Catch ex As Exception
-            MessageBox.Show(ex.Message.ToString, LNG.LoadString("ATarget", "ATarget", LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(ex.Message.ToString, MainForm.LNG.LoadString("ATarget", "ATarget", MainForm.LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -455,7 +455,7 @@ Partial Public Class DlgVolby
         If tercfilename.Length <= 0 Then
 
             szVystup = "Není zadán konfigurační soubor!"
-            MessageBox.Show(szVystup, LNG.LoadString("ATarget", "ATarget", LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(szVystup, MainForm.LNG.LoadString("ATarget", "ATarget", MainForm.LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
 
         End If
@@ -486,7 +486,7 @@ Partial Public Class DlgVolby
             End While
 
         Catch oError As Exception
-            MessageBox.Show(LNG.LoadString("LoadTargetErr", "Chyba v konfiguračním souboru terče!", LANG_ID) + vbCrLf + vbCrLf + oError.Message.ToString(), LNG.LoadString("ATarget", "ATarget", LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(MainForm.LNG.LoadString("LoadTargetErr", "Chyba v konfiguračním souboru terče!", MainForm.LANG_ID) + vbCrLf + vbCrLf + oError.Message.ToString(), MainForm.LNG.LoadString("ATarget", "ATarget", MainForm.LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             Return False
         Finally
@@ -509,7 +509,7 @@ Partial Public Class DlgVolby
         VELIKOSTI_TERCU = Nothing
         cbTarget.Items.Clear()
         'adresář pro terče
-        Dim adresarTercu As String = TERC_DIR
+        Dim adresarTercu As String = MainForm.TERC_DIR
 
         ' The combo order follows Directory.GetFiles, which does not promise any sorting. A
         ' missing TERC_DIR throws, which ends the Load handler at its catch.
@@ -532,7 +532,7 @@ Partial Public Class DlgVolby
     End Sub
 
     Private Sub btnZasahPachatele_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnZasahZvuk.Click
-        PrehrajZvuk(MainForm.SOUND_DIR & "\" & cbZasahPachatele.Text, 1)
+        MainForm.PrehrajZvuk(MainForm.SOUND_DIR & "\" & cbZasahPachatele.Text, 1)
     End Sub
 
     Private Sub Number_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtStredY.Validated, txtStredX.Validated, txtMaxRozmerTerce.Validated
@@ -693,7 +693,7 @@ Partial Public Class DlgVolby
             If ValidateNumber(txt.Text, d) Then
                 ' The accepted range is 0 to 65535 inclusive, the full TCP port range.
                 If d < 0 Or d > 65535 Then
-                    Throw New Exception(LNG.LoadString("NumWrongPort", "Port není správně zadaný!", LANG_ID))
+                    Throw New Exception(MainForm.LNG.LoadString("NumWrongPort", "Port není správně zadaný!", MainForm.LANG_ID))
 
                 End If
             End If
@@ -718,7 +718,7 @@ Partial Public Class DlgVolby
         OpenFileDialog.CheckFileExists = False
         OpenFileDialog.CheckPathExists = False
 
-        OpenFileDialog.Title = LNG.LoadString("SelectDB", "Vybrat databázi", LANG_ID)
+        OpenFileDialog.Title = MainForm.LNG.LoadString("SelectDB", "Vybrat databázi", MainForm.LANG_ID)
         OpenFileDialog.FileName = ""
 
         If (OpenFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK) Then
@@ -764,7 +764,7 @@ Partial Public Class DlgVolby
         OpenFileDialog.CheckFileExists = False
         OpenFileDialog.CheckPathExists = False
 
-        OpenFileDialog.Title = LNG.LoadString("SelectDBW", "Vybrat informační soubor pracovní skupiny", LANG_ID)
+        OpenFileDialog.Title = MainForm.LNG.LoadString("SelectDBW", "Vybrat informační soubor pracovní skupiny", MainForm.LANG_ID)
         OpenFileDialog.FileName = ""
 
         If (OpenFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK) Then
