@@ -8,12 +8,21 @@ Module App
     Private Running As Thread
 
     ''' <summary>
-    ''' Writes the settings (lines key=value of the section Hlavni), starts the program and returns
-    ''' its main form once Form1_Load has ended, answering the dialogs on the way.
+    ''' Writes the settings (lines key=value of the section Hlavni; none: no settings file) and
+    ''' starts the program.
     ''' </summary>
     Function Start(ByVal ParamArray settings() As String) As Global.ATarget.ATarget
+        File.Delete(Ini)
+        If settings.Length > 0 Then File.WriteAllText(Ini, "[Hlavni]" & vbCrLf & String.Join(vbCrLf, settings) & vbCrLf)
+        Return Run()
+    End Function
+
+    ''' <summary>
+    ''' Starts the program and returns its main form once Form1_Load has ended, answering the
+    ''' dialogs on the way.
+    ''' </summary>
+    Function Run() As Global.ATarget.ATarget
         Environment.CurrentDirectory = Folder
-        File.WriteAllText(Ini, "[Hlavni]" & vbCrLf & String.Join(vbCrLf, settings) & vbCrLf)
         Running = New Thread(Sub() GetType(Global.ATarget.ATarget).Assembly.EntryPoint.Invoke(Nothing, New Object() {New String() {}}))
         Running.SetApartmentState(ApartmentState.STA)
         Running.Start()
@@ -49,6 +58,16 @@ Module App
     ''' <summary>Runs code on the form's thread and returns its result.</summary>
     Function OnForm(Of T)(ByVal main As Form, ByVal f As Func(Of T)) As T
         Return CType(main.Invoke(f), T)
+    End Function
+
+    Sub OnForm(ByVal main As Form, ByVal a As MethodInvoker)
+        main.Invoke(a)
+    End Sub
+
+    '''<summary>Calls a method of the main form, however private, on the form's thread.</summary>
+    Function CallForm(ByVal main As Form, ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Dim m = main.GetType().GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public)
+        Return main.Invoke(Function() m.Invoke(main, args))
     End Function
 
     Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 20)

@@ -1,0 +1,85 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Drawing.Printing
+
+Public Class ToolsTests
+    <Fact>
+    Sub SoundPlaysOnlyAWaveFileAndOnlyWhileSoundIsOn()
+        Dim main = App.Start()
+        Try
+            Dim wav = main.SOUND_DIR & "\" & main.SOUND_ZASAH
+            Assert.True(OnForm(main, Function() main.PrehrajZvuk(wav, 1)))
+            Assert.False(OnForm(main, Function() main.PrehrajZvuk(main.SOUND_DIR & "\missing.wav", 1)))
+            Assert.False(OnForm(main, Function() main.PrehrajZvuk(main.SOUND_DIR & "\lang.txt", 1)))
+            main.ZVUK_POVOLEN = 0
+            Assert.False(OnForm(main, Function() main.PrehrajZvuk(wav, 1)))
+        Finally
+            App.Stop(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Sub TimeClientSetsTheClockFromTheServerAndTheTimeServerServesIt()
+        ' A time server of the test's own, on 127.0.0.1, in the layout that Daytime reads.
+        Dim server As New TcpListener(IPAddress.Loopback, 0)
+        server.Start()
+        Dim port = CType(server.LocalEndpoint, IPEndPoint).Port
+        server.BeginAcceptTcpClient(Sub(r)
+                                        Using c = server.EndAcceptTcpClient(r)
+                                            Dim b = Text.Encoding.ASCII.GetBytes(" 62977 31-05-06 07:08:09 50 0 0 123.0 UTC(NIST) * ")
+                                            c.GetStream().Write(b, 0, b.Length)
+                                        End Using
+                                    End Sub, Nothing)
+        Dim main = App.Start("TimeServer=2", "IPTimeServer=127.0.0.1", "PortTimeClient=" & port)
+        Try
+            ' The program, a time client, sets its clock; its own time server then serves it.
+            Daytime.StartTimeServer(port + 1)
+            Dim served As Date
+            WaitFor(Function()
+                        served = Daytime.GetTime("127.0.0.1", port + 1)
+                        Return served.Year = 2031
+                    End Function)
+            Assert.Equal(New Date(2031, 5, 6), served.Date)
+            Assert.InRange(served.TimeOfDay, New TimeSpan(0, 7, 8, 9), New TimeSpan(0, 7, 8, 30))
+        Finally
+            Daytime.EndTimeServer()
+            Daytime.SetWindowsClock(Date.UtcNow)
+            server.Stop()
+            App.Stop(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Sub TimeClientWithoutAServerReportsTheError()
+        Dim main = App.Start("TimeServer=2", "IPTimeServer=127.0.0.1", "PortTimeClient=9")
+        Try
+            WaitFor(Function() OnForm(main, Function() main.tsLabel.Text) = "Chyba při synchronizaci času!")
+        Finally
+            App.Stop(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Sub PrintingDrawsTheSampleTemplateWithTheHits()
+        Dim main = App.Start("PrintTemplate=vzor.prn", "LastName=Jan Novak")
+        Try
+            App.CallForm(main, "PridejZasah", 159, 159, 1, -1)
+            App.CallForm(main, "PridejZasah", 180, 150, 1, -1)
+            Dim page As New Bitmap(850, 1100)
+            Using g = Graphics.FromImage(page)
+                g.Clear(Color.White)
+                Dim e As New PrintPageEventArgs(g, New Rectangle(0, 0, 850, 1100), New Rectangle(0, 0, 850, 1100), New PageSettings())
+                OnForm(main, Sub() main.Tiskni(e, main.MyPrintDocument))
+            End Using
+            ' Target (black centre), the two shots (red) and the five texts.
+            Assert.True(page.GetPixel(400, 412).R < 100)
+            Assert.Equal(Color.Red.ToArgb(), page.GetPixel(400, 360).ToArgb())
+            Assert.Equal(Color.Red.ToArgb(), page.GetPixel(462, 334).ToArgb())
+            For Each box In {New Rectangle(50, 20, 700, 40), New Rectangle(50, 70, 700, 30), New Rectangle(50, 630, 340, 30), New Rectangle(410, 630, 340, 30), New Rectangle(50, 670, 700, 30)}
+                Assert.True(Enumerable.Range(box.Left, box.Width).Any(Function(x) Enumerable.Range(box.Top, box.Height).Any(Function(y) page.GetPixel(x, y).R < 100)), box.ToString())
+            Next
+        Finally
+            App.Stop(main)
+        End Try
+    End Sub
+End Class
