@@ -535,14 +535,14 @@ Partial Public Class DlgVolby
         MainForm.PrehrajZvuk(MainForm.SOUND_DIR & "\" & cbZasahPachatele.Text, 1)
     End Sub
 
-    Private Sub Number_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtStredY.Validated, txtStredX.Validated, txtMaxRozmerTerce.Validated
+    Private Sub Number_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtStredY.Validated, txtStredX.Validated, txtMaxRozmerTerce.Validated, txtHitIs.Validated, txtMDBSaveFolder.Validated
         ErrorProvider1.SetError(CType(sender, Control), "")
     End Sub
 
-    Private Sub Number_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtStredY.Validating, txtStredX.Validating, txtMaxRozmerTerce.Validating
+    Private Sub Number_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtStredY.Validating, txtStredX.Validating, txtMaxRozmerTerce.Validating, txtHitIs.Validating
         Dim d As Double
         Dim txtPrumNaboje As System.Windows.Forms.TextBox
-        ' This local txtPrumNaboje is the sender, one of the three boxes listed in Handles. It
+        ' This local txtPrumNaboje is the sender, one of the boxes listed in Handles. It
         ' hides the form field of the same name.
         txtPrumNaboje = sender
         Try
@@ -651,7 +651,7 @@ Partial Public Class DlgVolby
         End If
     End Sub
 
-    Private Sub txtIP_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtIP.Validated
+    Private Sub txtIP_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtIP.Validated, txtIPTimeServer.Validated
         ErrorProvider1.SetError(CType(sender, Control), "")
     End Sub
 
@@ -675,7 +675,7 @@ Partial Public Class DlgVolby
         End Try
     End Sub
 
-    Private Sub txtPort_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPort.Validated
+    Private Sub txtPort_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPort.Validated, txtTimeServerPort.Validated, txtTimeServerPort2.Validated
         ErrorProvider1.SetError(CType(sender, Control), "")
     End Sub
 
@@ -817,6 +817,148 @@ Partial Public Class DlgVolby
             ' had.
             lblTimeServerPort.Enabled = False  'port sedym
             txtTimeServerPort.Enabled = False
+        End If
+    End Sub
+
+    Private Sub chbPCneniServer_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chbPCneniServer.CheckedChanged
+        If chbPCneniServer.Checked = True Then
+            lblIPTimeServer.Enabled = True
+            txtIPTimeServer.Enabled = True
+            lblTimeServerPort2.Enabled = True
+            txtTimeServerPort2.Enabled = True
+
+            lblTimeServerRef.Enabled = True
+            numTimeServerRef.Enabled = True
+            lblTimeServerMin.Enabled = True
+
+            ' Checking this clears chbPCjeServer, so at most one time-server mode is active.
+            chbPCjeServer.Checked = False
+
+            lblTimeServerPort.Enabled = False
+            txtTimeServerPort.Enabled = False
+        Else
+            lblIPTimeServer.Enabled = False
+            txtIPTimeServer.Enabled = False
+            lblTimeServerPort2.Enabled = False
+            txtTimeServerPort2.Enabled = False
+
+            lblTimeServerRef.Enabled = False
+            numTimeServerRef.Enabled = False
+            lblTimeServerMin.Enabled = False
+        End If
+    End Sub
+
+    Private Sub chbZasahNezasahTerc_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chbZasahNezasahTerc.CheckedChanged
+        ' When the target decides hit or miss, the centre, the size and the hit limit are not used.
+        Dim zTerce As Boolean = chbZasahNezasahTerc.Checked
+        txtStredX.Enabled = Not zTerce
+        txtStredY.Enabled = Not zTerce
+        txtMaxRozmerTerce.Enabled = Not zTerce
+        lblHitIs1.Enabled = Not zTerce
+        txtHitIs.Enabled = Not zTerce
+        lblHitIs2.Enabled = Not zTerce
+    End Sub
+
+    Private Sub cbUkladat_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbUkladat.SelectedIndexChanged
+        Select Case cbUkladat.SelectedIndex
+            Case 0
+                grpUkladaniMDB.Visible = False
+                grpUkladaniTXT.Visible = False
+            Case 1
+                grpUkladaniMDB.Visible = True
+                grpUkladaniTXT.Visible = False
+            Case 2
+                grpUkladaniMDB.Visible = False
+                grpUkladaniTXT.Visible = True
+        End Select
+    End Sub
+
+    Private Sub btnSelTXTSaveFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelTXTSaveFolder.Click
+        OpenFileDialog.Filter = "Text (*.txt)|*.txt"
+        If (txtTXTSaveFolder.Text.Length > 0) Then
+            OpenFileDialog.InitialDirectory = Path.GetDirectoryName(txtTXTSaveFolder.Text)
+        End If
+        OpenFileDialog.DefaultExt = Path.GetExtension(txtTXTSaveFolder.Text)
+        OpenFileDialog.CheckFileExists = False
+        OpenFileDialog.CheckPathExists = False
+
+        OpenFileDialog.Title = MainForm.LNG.LoadString("SelectDB", "Vybrat databázi", MainForm.LANG_ID)
+        OpenFileDialog.FileName = ""
+
+        If (OpenFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK) Then
+            Dim s As String
+            s = OpenFileDialog.FileName
+
+            Dim success As Boolean
+            Dim root As String
+            Dim outPath As New Text.StringBuilder(260)
+
+            root = Application.ExecutablePath
+            root = Path.GetDirectoryName(root)
+
+            ' Make the output path relative
+            success = PathRelativePathTo _
+                (outPath, _
+                 root, FileAttributes.Directory, _
+                 s, FileAttributes.Directory)
+
+            ' The same relative-path rule applies as for the MDB file.
+            If success AndAlso outPath.Length > 0 Then
+                s = outPath.ToString()
+
+            End If
+
+            txtTXTSaveFolder.Text = s
+        End If
+    End Sub
+
+    Private Sub txtIPTimeServer_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtIPTimeServer.Validating
+        ' The address is checked only when this computer takes its time from a server; a missing
+        ' address is reported by OK.
+        If Not chbPCneniServer.Checked Then
+            Return
+        End If
+
+        Dim txt As System.Windows.Forms.TextBox
+        txt = sender
+        Try
+            If txt.Text.Length > 0 Then
+                ValidateIPAddress(txt.Text)
+            End If
+        Catch ex As Exception
+            e.Cancel = True
+            txt.Select(0, txt.Text.Length)
+            ErrorProvider1.SetError(CType(txt, Control), ex.Message)
+        End Try
+    End Sub
+
+    Private Sub txtTimeServerPort_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtTimeServerPort.Validating, txtTimeServerPort2.Validating
+        Dim d As Double
+        Dim txt As System.Windows.Forms.TextBox
+        txt = sender
+
+        Try
+            If ValidateNumber(txt.Text, d) Then
+                If d < 0 Or d > 65535 Then
+                    Throw New Exception(MainForm.LNG.LoadString("NumWrongPort", "Port není správně zadaný!", MainForm.LANG_ID))
+                End If
+            End If
+
+        Catch ex As Exception
+            e.Cancel = True
+            txt.Select(0, txt.Text.Length)
+            ErrorProvider1.SetError(CType(txt, Control), ex.Message)
+        End Try
+    End Sub
+
+    Private Sub txtMDBSaveFolder_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtMDBSaveFolder.Validating
+        ' Saving to MDB needs a file that the program takes for a database: .mdb or .MDB. Empty
+        ' text is accepted, so that the browse button can still be reached.
+        Dim ext As String = Path.GetExtension(txtMDBSaveFolder.Text)
+        If cbUkladat.SelectedIndex = 1 And txtMDBSaveFolder.Text.Length > 0 And Not (ext = ".mdb" Or ext = ".MDB") Then
+            e.Cancel = True
+            txtMDBSaveFolder.Select(0, txtMDBSaveFolder.Text.Length)
+            ErrorProvider1.SetError(txtMDBSaveFolder, MainForm.LNG.LoadString("MDBWrongFile", "Databáze musí být soubor .mdb!", MainForm.LANG_ID))
         End If
     End Sub
 End Class

@@ -37,20 +37,56 @@ Module App
     End Function
 
     ''' <summary>
-    ''' Answers the open dialogs as a user would: message boxes with OK, and the target search
-    ''' dialog once the search has ended.
+    ''' Answers the open dialogs as a user would: message boxes with their first button, and the
+    ''' target search dialog once the search has ended. The program's other dialogs stay open.
     ''' </summary>
     Sub CloseDialogs()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-            If TypeOf f Is Global.ATarget.ATarget OrElse Not f.IsHandleCreated OrElse Not f.Visible Then Continue For
-            If TypeOf f Is Global.ATarget.DlgFindTarget AndAlso Not CType(f, Global.ATarget.DlgFindTarget).OK_Button.Enabled Then Continue For
-            f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
+            If Not f.IsHandleCreated OrElse Not f.Visible Then Continue For
+            Dim search = TryCast(f, Global.ATarget.DlgFindTarget)
+            If search Is Nothing AndAlso f.GetType().Assembly Is GetType(Form).Assembly Then
+                Dim first = f.Controls.OfType(Of Button).OrderBy(Function(b) b.Left).First()
+                f.BeginInvoke(New MethodInvoker(AddressOf first.PerformClick))
+            ElseIf search IsNot Nothing AndAlso search.OK_Button.Enabled Then
+                f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
+            End If
         Next
     End Sub
 
+    '''<summary>Waits for a dialog of the program to be shown, answering message boxes meanwhile.</summary>
+    Function Dialog(Of T As Form)() As T
+        Dim d As T = Nothing
+        WaitFor(Function()
+                    CloseDialogs()
+                    d = Application.OpenForms.OfType(Of T).FirstOrDefault()
+                    Return d IsNot Nothing AndAlso d.IsHandleCreated AndAlso d.Visible
+                End Function)
+        Return d
+    End Function
+
+    '''<summary>Starts the simulated target with these arguments and shots; the caller kills it.</summary>
+    Function Device(ByVal shots As String, ByVal args As String) As Process
+        Dim file = Path.Combine(Folder, "shots.txt")
+        IO.File.WriteAllText(file, shots)
+        Dim p = Process.Start(New ProcessStartInfo(Path.Combine(Folder, "simtarget"), args & " " & file) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        p.StandardOutput.ReadLine()
+        Return p
+    End Function
+
+    Function FreePort() As Integer
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        FreePort = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+    End Function
+
     ''' <summary>Closes the main form and waits for the program to end.</summary>
     Sub [Stop](ByVal main As Global.ATarget.ATarget)
-        CloseDialogs()
+        WaitFor(Function()
+                    CloseDialogs()
+                    ' The main form is enabled again when a modal dialog has returned.
+                    Return Application.OpenForms.Count = 1 AndAlso OnForm(main, Function() main.Enabled)
+                End Function)
         main.BeginInvoke(New MethodInvoker(AddressOf main.Close))
         Assert.True(Running.Join(20000), "the program did not end")
     End Sub

@@ -50,11 +50,20 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Sub TimeClientWithoutAServerReportsTheError()
+    Sub TimeSynchronisationWithoutAServerFailsAndLeavesTheClock()
         Dim main = App.Start("TimeServer=2", "IPTimeServer=127.0.0.1", "PortTimeClient=9")
         Try
-            WaitFor(Function() OnForm(main, Function() main.tsLabel.Text) = "Chyba při synchronizaci času!")
+            Assert.Equal(0, App.CallForm(main, "SynchronizujCas"))
+            Dim port = App.FreePort()
+            Daytime.StartTimeServer(port)
+            Dim served As Date
+            WaitFor(Function()
+                        served = Daytime.GetTime("127.0.0.1", port)
+                        Return served > Date.MinValue
+                    End Function)
+            Assert.InRange(served, Date.UtcNow.AddMinutes(-1), Date.UtcNow.AddMinutes(1))
         Finally
+            Daytime.EndTimeServer()
             App.Stop(main)
         End Try
     End Sub
