@@ -20,4 +20,24 @@ Public Class TargetTests
             dev.Kill()
         End Try
     End Sub
+
+    <Fact>
+    Sub FoundOverTheSerialPortAndTheCalibrationHitBecomesTheCentre()
+        Dim dev = App.Device("S 150 170 1 64" & vbLf & "S 150 170 1 64" & vbLf, "-a 5 -i 1500 -s /dev/ttyS9")
+        Dim main = App.Start("Komunikace=COM", "CommPort=/dev/ttyS9")
+        Try
+            Assert.Equal("5", OnForm(main, Function() main.lblTargetAdd.Text))
+            OnForm(main, Sub() main.MenuKalibrationStart.PerformClick())
+            WaitFor(Function() main.STRED_TERC_X = 150 AndAlso main.STRED_TERC_Y = 170)
+            OnForm(main, Sub() main.MenuKalibrationStart.PerformClick())
+            ' After calibration the same spot is the centre: a ten.
+            WaitFor(Function() OnForm(main, Function() main.TabZasahy.Rows.Count) = 2)
+            Assert.StartsWith("10.", OnForm(main, Function() main.lblPoint.Text))
+        Finally
+            App.Stop(main)
+            dev.Kill()
+            File.Delete("/dev/ttyS9")
+        End Try
+        Assert.Contains("StredTerceX=150", File.ReadAllText(App.Ini))
+    End Sub
 End Class
