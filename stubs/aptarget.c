@@ -5,12 +5,14 @@
 #include <arpa/inet.h>
 #include <errno.h>
 #include <fcntl.h>
+#include <linux/serial.h>
 #include <netinet/in.h>
 #include <poll.h>
 #include <pthread.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
+#include <sys/ioctl.h>
 #include <sys/socket.h>
 #include <termios.h>
 #include <unistd.h>
@@ -29,6 +31,8 @@ static pthread_mutex_t loglock = PTHREAD_MUTEX_INITIALIZER;
 
 static void close_fd(void)
 {
+    /* Output that a port without a device cannot send is dropped, so close does not wait. */
+    if (fd >= 0) tcflush(fd, TCIOFLUSH);
     if (fd >= 0) close(fd);
     fd = -1;
     connected = 0;
@@ -54,10 +58,16 @@ static speed_t speed(int baud)
 int OpenConnection(const char *name, int baudrate, int xysize)
 {
     struct termios t;
+    struct serial_struct ss;
     (void)xysize;
     close_fd();
     fd = open(name, O_RDWR | O_NOCTTY | O_NONBLOCK);
     if (fd < 0) return 0;
+    /* A UART without a device never sends its output; close must not wait for it. */
+    if (ioctl(fd, TIOCGSERIAL, &ss) == 0) {
+        ss.closing_wait = ASYNC_CLOSING_WAIT_NONE;
+        ioctl(fd, TIOCSSERIAL, &ss);
+    }
     if (tcgetattr(fd, &t) != 0) {
         close_fd();
         return 0;
