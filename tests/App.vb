@@ -6,6 +6,7 @@ Module App
     Public ReadOnly Folder As String = AppDomain.CurrentDomain.BaseDirectory
     Public ReadOnly Ini As String = Path.Combine(Folder, "AiTarget.dll")
     Private Running As Thread
+    Private ReadOnly Answered As New HashSet(Of Form)
 
     ''' <summary>
     ''' Writes the settings (lines key=value of the section Hlavni; none: no settings file) and
@@ -42,10 +43,11 @@ Module App
     ''' </summary>
     Sub CloseDialogs()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-            If Not f.IsHandleCreated OrElse Not f.Visible Then Continue For
+            If Not f.IsHandleCreated OrElse Not f.Visible OrElse Answered.Contains(f) Then Continue For
             Dim search = TryCast(f, Global.ATarget.DlgFindTarget)
             If search Is Nothing AndAlso f.GetType().Assembly Is GetType(Form).Assembly Then
                 Dim first = f.Controls.OfType(Of Button).OrderBy(Function(b) b.Left).First()
+                Answered.Add(f)
                 f.BeginInvoke(New MethodInvoker(AddressOf first.PerformClick))
             ElseIf search IsNot Nothing AndAlso search.OK_Button.Enabled Then
                 f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
