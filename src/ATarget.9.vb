@@ -33,7 +33,7 @@ Partial Public Class ATarget
         WritePrivateProfileString(txtsoubor, "Col8", """ActTime"" date", sch)
         WritePrivateProfileString(txtsoubor, "Col9", """DiffTime"" Integer", sch)
         WritePrivateProfileString(txtsoubor, "Col10", """Gun"" Integer", sch)
-        WritePrivateProfileString(txtsoubor, "Col11", """Points"" Integer", sch)
+        WritePrivateProfileString(txtsoubor, "Col11", """Points"" Float", sch)
         WritePrivateProfileString(txtsoubor, "Col12", """Hit"" Integer", sch)
         WritePrivateProfileString(txtsoubor, "Col13", """Hits"" Integer", sch)
         WritePrivateProfileString(txtsoubor, "Col14", """X"" Integer", sch)

@@ -1237,7 +1237,7 @@ dalsikolo:
         WritePrivateProfileString(txtsoubor, "Col8", """ActTime"" date", inifile)
         WritePrivateProfileString(txtsoubor, "Col9", """DiffTime"" Integer", inifile)
         WritePrivateProfileString(txtsoubor, "Col10", """Gun"" Integer", inifile)
-        WritePrivateProfileString(txtsoubor, "Col11", """Points"" Integer", inifile)
+        WritePrivateProfileString(txtsoubor, "Col11", """Points"" Float", inifile)
         WritePrivateProfileString(txtsoubor, "Col12", """Hit"" Integer", inifile)
         WritePrivateProfileString(txtsoubor, "Col13", """Hits"" Integer", inifile)
         WritePrivateProfileString(txtsoubor, "Col14", """X"" Integer", inifile)
@@ -2041,10 +2041,17 @@ dalsikolo:
                 End If
                 If type_db = 2 Then
                     Jmeno_Tabulky = Path.GetFileName(SAVE_DB_FILE)
+                    ' A text database deletes the selected round, within its day and session.
+                    DatumCasStart = CType(tvSeznam.SelectedNode.Parent.Parent.Parent.Tag, DateTime)
+                    DatumCasEnd = New DateTime(DatumCasStart.Year, DatumCasStart.Month, DatumCasStart.Day, 23, 59, 59)
                     zprava = "DELETE FROM " & Jmeno_Tabulky & " WHERE ShootPlace=" & tvSeznam.SelectedNode.Parent.Parent.Tag & " AND Round=" & tvSeznam.SelectedNode.Tag.ToString & " AND ActTime>=" & _
                     DatumCasStart.ToString("#MM/dd/yyyy hh:mm:ss tt#", New CultureInfo("en-US")) & _
                     " AND ActTime<=" & DatumCasEnd.ToString("#MM/dd/yyyy hh:mm:ss tt#", New CultureInfo("en-US")) & _
-                    " AND ID>=" & tvSeznam.SelectedNode.Parent.Tag & " AND ID<" & tvSeznam.SelectedNode.Parent.NextNode.Tag
+                    " AND ID>=" & tvSeznam.SelectedNode.Parent.Tag & If(IsNothing(tvSeznam.SelectedNode.Parent.NextNode), "", " AND ID<" & tvSeznam.SelectedNode.Parent.NextNode.Tag)
+                    Dim KONNECT As OleDbConnection = OpenMdbConnection()
+                    Dim cmd As New OleDbCommand(zprava, KONNECT)
+                    cmd.ExecuteNonQuery()
+                    CloseMdbConnection(KONNECT)
                 End If
 
                 'obnovím strom a zobrazení dat

@@ -23,6 +23,7 @@ static int fd = -1;          /* the open serial tty or socket */
 static int connected;        /* the socket's connect has finished */
 static int searching;        /* HledaniTerce(1): only answers are handed out */
 static int address = -1;     /* the address the device announced */
+static int handed;           /* PrislySouradnice was called since the last SouradniceJsouOK */
 static char in[BUF];         /* bytes read and not yet handed out */
 static int len;
 static char logbuf[65536];
@@ -159,6 +160,7 @@ int PrislySouradnice(int *ok, int *x, int *y, int *gun, int *target, int *hit, i
     int start = 0, end, n, a, f[5];
     char line[256];
     (void)index;
+    handed = 1;
     *ok = 0;
     *gun = -1;
     if (fd >= 0 && connected && len < BUF) {
@@ -200,8 +202,15 @@ int PrislySouradnice(int *ok, int *x, int *y, int *gun, int *target, int *hit, i
     return 0;
 }
 
+/* Readings that come while the program reads none (STOP) are taken as done and dropped. */
 int SouradniceJsouOK(void)
 {
+    if (!handed && !searching && fd >= 0 && connected) {
+        while (read(fd, in, BUF) > 0) {
+        }
+        len = 0;
+    }
+    handed = 0;
     return 1;
 }
 

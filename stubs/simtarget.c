@@ -43,6 +43,7 @@ static void session(int fd)
             if (n <= 0) return;
             for (i = 0; i < n; i++) {
                 if (buf[i] != '?') continue;
+                usleep(300000); /* a device answers after its radio round trip, not at once */
                 n = snprintf(answer, sizeof answer, "A %d\n", address);
                 if (write(fd, answer, (size_t)n) != n) return;
                 if (!started) next_shot = now_ms() + interval;

@@ -7,6 +7,8 @@ Module App
     Public ReadOnly Ini As String = Path.Combine(Folder, "AiTarget.dll")
     Private Running As Thread
     Private ReadOnly Answered As New HashSet(Of Form)
+    '''<summary>The texts of the message boxes and of the ended target searches, as answered.</summary>
+    Public ReadOnly Shown As New List(Of String)
 
     ''' <summary>
     ''' Writes the settings (lines key=value of the section Hlavni; none: no settings file) and
@@ -14,6 +16,9 @@ Module App
     ''' </summary>
     Function Start(ByVal ParamArray settings() As String) As Global.ATarget.ATarget
         File.Delete(Ini)
+        SyncLock Shown
+            Shown.Clear()
+        End SyncLock
         If settings.Length > 0 Then File.WriteAllText(Ini, "[Hlavni]" & vbCrLf & String.Join(vbCrLf, settings) & vbCrLf)
         Return Run()
     End Function
@@ -48,11 +53,27 @@ Module App
             If search Is Nothing AndAlso f.GetType().Assembly Is GetType(Form).Assembly Then
                 Dim first = f.Controls.OfType(Of Button).OrderBy(Function(b) b.Left).First()
                 Answered.Add(f)
+                Note(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f))
                 f.BeginInvoke(New MethodInvoker(AddressOf first.PerformClick))
             ElseIf search IsNot Nothing AndAlso search.OK_Button.Enabled Then
-                f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
+                ' The program may close the dialog itself meanwhile.
+                Answered.Add(f)
+                Try
+                    f.BeginInvoke(New MethodInvoker(Sub()
+                                                        If f.IsDisposed OrElse Not f.Visible Then Return
+                                                        Note(search.msgText.Text)
+                                                        f.Close()
+                                                    End Sub))
+                Catch ex As InvalidOperationException
+                End Try
             End If
         Next
+    End Sub
+
+    Private Sub Note(ByVal text As String)
+        SyncLock Shown
+            Shown.Add(text)
+        End SyncLock
     End Sub
 
     '''<summary>Waits for a dialog of the program to be shown, answering message boxes meanwhile.</summary>
@@ -107,6 +128,18 @@ Module App
         Dim m = main.GetType().GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public)
         Return main.Invoke(Function() m.Invoke(main, args))
     End Function
+
+    '''<summary>Raises an event of a control as the user's action does, e.g. OnDoubleClick.</summary>
+    Sub Raise(ByVal control As Control, ByVal method As String, ByVal e As EventArgs)
+        control.Invoke(Sub() control.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(control, {e}))
+    End Sub
+
+    '''<summary>Edits a label as the user does: double-click, type, Enter.</summary>
+    Sub Edit(ByVal label As Label, ByVal box As TextBox, ByVal text As String)
+        Raise(label, "OnDoubleClick", EventArgs.Empty)
+        box.Invoke(Sub() box.Text = text)
+        Raise(box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+    End Sub
 
     Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 20)
         Dim till As Date = Now.AddSeconds(seconds)

@@ -1,0 +1,101 @@
+Public Class SavingTests
+    Private Shared Function Queue(ByVal main As Global.ATarget.ATarget) As Object
+        Return main.GetType().GetField("ZASAHYDB", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(main)
+    End Function
+
+    '''<summary>Two hits of round 1, then, the round edited to 2, one hit of round 2.</summary>
+    Private Shared Sub ShootTwoRounds(ByVal main As Global.ATarget.ATarget)
+        CallForm(main, "PridejZasah", 159, 159, 1, 64)
+        CallForm(main, "PridejZasah", 175, 159, 1, 64)
+        App.Edit(main.lblKolo, main.txtKolo, "2")
+        CallForm(main, "PridejZasah", 230, 159, 1, 64)
+    End Sub
+
+    '''<summary>Starts the program with these settings against a simulated target over TCP.</summary>
+    Private Shared Function StartWithTarget(ByRef dev As Process, ByVal ParamArray settings() As String) As Global.ATarget.ATarget
+        Dim port = App.FreePort()
+        dev = App.Device("", "-p " & port)
+        Return App.Start(settings.Concat({"Komunikace=TCP", "IP=127.0.0.1", "IPPort=" & port}).ToArray())
+    End Function
+
+    '''<summary>A connection of the program's own database layer (the Jet stand-in here).</summary>
+    Private Shared Function Connect(ByVal source As String) As Object
+        Dim conn = Activator.CreateInstance(GetType(Global.ATarget.ATarget).Assembly.GetType("System.Data.OleDb.OleDbConnection"), "Data Source=" & source)
+        conn.Open()
+        Return conn
+    End Function
+
+    <Fact>
+    Sub CreateMDBFileMakesTheTablesAndAMissingColumnIsAdded()
+        Dim mdb = Path.Combine(App.Folder, "new.mdb")
+        File.Delete(mdb)
+        Dim main = App.Start()
+        Try
+            CallForm(main, "CreateMDBFile", mdb, "", "", "")
+            Dim conn = Connect(mdb)
+            ' 0: the column is there; a missing one is added by the given SQL, then found.
+            Assert.Equal(0L, CallForm(main, "KontrolaSloupceMDB", conn, "TargetConf", "HitIs", "SELECT 1 FROM NoSuchTable"))
+            Assert.Equal(-2147217904L, CallForm(main, "KontrolaMDBExecute", conn, "SELECT TOP 1 Note FROM Hits"))
+            Assert.Equal(0L, CallForm(main, "KontrolaSloupceMDB", conn, "Hits", "Note", "ALTER TABLE Hits ADD Note int default 0"))
+            Assert.Equal(0L, CallForm(main, "KontrolaMDBExecute", conn, "SELECT TOP 1 Note FROM Hits"))
+            Assert.Equal(-2147217865L, CallForm(main, "KontrolaMDBExecute", conn, "SELECT TOP 1 ID FROM NoSuchTable"))
+            conn.Close()
+        Finally
+            App.Stop(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Sub InACompetitionTheSaveThreadWritesEachHitToTheMdb()
+        Dim mdb = Path.Combine(App.Folder, "hits.mdb")
+        File.Delete(mdb)
+        Dim dev As Process = Nothing
+        Dim main = StartWithTarget(dev, "Mode=1", "AktivacePrvnimZasahem=1", "UkladatMDBData=1", "MdbFile=" & mdb)
+        Try
+            ShootTwoRounds(main)
+            ' The save thread writes the queued hits, then drops the queue.
+            WaitFor(Function() Queue(main) Is Nothing)
+        Finally
+            App.Stop(main)
+            dev.Kill()
+        End Try
+        Dim hits As New DataTable()
+        Dim adapter = Activator.CreateInstance(GetType(Global.ATarget.ATarget).Assembly.GetType("System.Data.OleDb.OleDbDataAdapter"), "SELECT Round, LineNum, Points, Hit, X, ActTime FROM Hits ORDER BY ID", Connect(mdb))
+        adapter.Fill(hits)
+        Assert.Equal({"1 1 10 1 159", "1 2 9 1 175", "2 3 2.125 0 230"}, hits.Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray.Take(5))))
+        Assert.Equal(Date.Today, CDate(hits.Rows(0)("ActTime")).Date)
+    End Sub
+
+    <Fact>
+    Sub AtStartTheQueuedHitsAreSavedToATextFileWithItsSchemaAndTargetConfiguration()
+        Dim txt = Path.Combine(App.Folder, "txt", "hits.txt")
+        If Directory.Exists(Path.GetDirectoryName(txt)) Then Directory.Delete(Path.GetDirectoryName(txt), True)
+        Dim dev As Process = Nothing
+        Dim main = StartWithTarget(dev, "Mode=1", "AktivacePrvnimZasahem=1", "ZeptatNaUlozeni=1")
+        Try
+            ShootTwoRounds(main)
+            ' START asks whether to save the previous hits (Yes), then where; the folder is made.
+            main.BeginInvoke(New MethodInvoker(AddressOf main.MenuActionStart.PerformClick))
+            Dim dlg = App.Dialog(Of DlgSaveHits)()
+            OnForm(dlg, Sub()
+                            dlg.cbUkladat.SelectedIndex = 2
+                            dlg.txtTXTSaveFolder.Text = txt
+                        End Sub)
+            dlg.BeginInvoke(New MethodInvoker(AddressOf dlg.OK_Button.PerformClick))
+            WaitFor(Function()
+                        App.CloseDialogs()
+                        Return Queue(main) Is Nothing
+                    End Function)
+        Finally
+            App.Stop(main)
+            dev.Kill()
+        End Try
+        ' Through the text driver: the file is a table typed by schema.ini.
+        Dim hits As New DataTable()
+        Dim conn = Activator.CreateInstance(GetType(Global.ATarget.ATarget).Assembly.GetType("System.Data.OleDb.OleDbConnection"), "Data Source=" & Path.GetDirectoryName(txt) & ";Extended Properties=""Text;HDR=Yes;FMT=Delimited""")
+        Dim adapter = Activator.CreateInstance(GetType(Global.ATarget.ATarget).Assembly.GetType("System.Data.OleDb.OleDbDataAdapter"), "SELECT ID, Round, Points FROM hits.txt WHERE Round=2", conn)
+        adapter.Fill(hits)
+        Assert.Equal("3 2 2.125", String.Join(" ", hits.Rows(0).ItemArray))
+        Assert.Contains("1" & vbTab & "treninkovy.png" & vbTab, File.ReadAllText(Path.Combine(App.Folder, "txt", "hits_TargetConf.txt")))
+    End Sub
+End Class
