@@ -18,7 +18,6 @@ Namespace Global.System.Data.OleDb
     End Enum
 
     Public Class OleDbParameter
-        Public Property ParameterName As String
         Public Property Value As Object
     End Class
 
@@ -30,7 +29,7 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Public Function AddWithValue(ByVal name As String, ByVal value As Object) As OleDbParameter
-            Dim p As New OleDbParameter With {.ParameterName = name, .Value = value}
+            Dim p As New OleDbParameter With {.Value = value}
             Add(p)
             Return p
         End Function
@@ -82,12 +81,11 @@ Namespace Global.System.Data.OleDb
 
         ''' <summary>Runs the translated SQL on the open connection, with Jet's error codes.</summary>
         Friend Function Run(Of T)(ByVal work As Func(Of Global.Mono.Data.Sqlite.SqliteCommand, T)) As T
-            If Connection Is Nothing OrElse Connection.Sqlite Is Nothing Then Throw New InvalidOperationException("The connection is not open.")
             Dim sql As String = Translate(CommandText, Connection.Folder IsNot Nothing)
             Try
                 Dim tables As New List(Of TextTable)
                 If Connection.Folder IsNot Nothing Then
-                    For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(sql, "\b(?:FROM|INTO|UPDATE)\s+""([^""]+)""", Text.RegularExpressions.RegexOptions.IgnoreCase)
+                    For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(sql, "\bFROM\s+""([^""]+)""", Text.RegularExpressions.RegexOptions.IgnoreCase)
                         tables.Add(New TextTable(Connection, m.Groups(1).Value))
                     Next
                 End If
@@ -117,7 +115,7 @@ Namespace Global.System.Data.OleDb
             sql = re(sql, "=\s*Now\b", Function(m) "=datetime('now','localtime')")
             Dim top = Text.RegularExpressions.Regex.Match(sql, "^\s*SELECT\s+TOP\s+(\d+)\s+", Text.RegularExpressions.RegexOptions.IgnoreCase)
             If top.Success Then sql = "SELECT " & sql.Substring(top.Length) & " LIMIT " & top.Groups(1).Value
-            If textDriver Then sql = re(sql, "\b(FROM|INTO|UPDATE)\s+([^\s""(),;]+)", Function(m) m.Groups(1).Value & " """ & m.Groups(2).Value & """")
+            If textDriver Then sql = re(sql, "\bFROM\s+([^\s""(),;]+)", Function(m) "FROM """ & m.Groups(1).Value & """")
             Return sql
         End Function
     End Class
@@ -137,7 +135,7 @@ Namespace Global.System.Data.OleDb
                 Return Command.Run(Function(c)
                                        Using r = c.ExecuteReader()
                                            For i As Integer = 0 To r.FieldCount - 1
-                                               If Not table.Columns.Contains(r.GetName(i)) Then table.Columns.Add(r.GetName(i), r.GetFieldType(i))
+                                               table.Columns.Add(r.GetName(i), r.GetFieldType(i))
                                            Next
                                            While r.Read()
                                                Dim values(r.FieldCount - 1) As Object
@@ -206,9 +204,9 @@ Namespace Global.System.Data.OleDb
                 Dim m = Text.RegularExpressions.Regex.Match(t, "^Col\d+\s*=\s*""?([^""]+?)""?\s+(\w+)", Text.RegularExpressions.RegexOptions.IgnoreCase)
                 If inSection AndAlso m.Success Then
                     Select Case m.Groups(2).Value.ToUpperInvariant()
-                        Case "INTEGER", "LONG", "SHORT", "BYTE" : types(m.Groups(1).Value.ToUpperInvariant()) = "INTEGER"
-                        Case "FLOAT", "DOUBLE", "SINGLE", "CURRENCY" : types(m.Groups(1).Value.ToUpperInvariant()) = "REAL"
-                        Case "DATE", "DATETIME" : types(m.Groups(1).Value.ToUpperInvariant()) = "DATETIME"
+                        Case "INTEGER" : types(m.Groups(1).Value.ToUpperInvariant()) = "INTEGER"
+                        Case "FLOAT" : types(m.Groups(1).Value.ToUpperInvariant()) = "REAL"
+                        Case "DATE" : types(m.Groups(1).Value.ToUpperInvariant()) = "DATETIME"
                         Case Else : types(m.Groups(1).Value.ToUpperInvariant()) = "TEXT"
                     End Select
                 End If
