@@ -166,7 +166,7 @@ Namespace Global.System.Data.OleDb
             Me.Name = name
             Dim file As String = IO.Path.Combine(conn.Folder, name)
             If Not IO.File.Exists(file) Then Throw New OleDbException("The Microsoft Jet database engine could not find the object '" & name & "'.", -2147217865)
-            Lines = IO.File.ReadAllLines(file, Text.Encoding.Default)
+            Lines = IO.File.ReadAllLines(file)
             Dim columns() As String = If(Lines.Length > 0, Lines(0).Split(ControlChars.Tab), New String() {})
             Dim types As Dictionary(Of String, String) = SchemaTypes()
             Dim names As New List(Of String)
@@ -247,7 +247,7 @@ Namespace Global.System.Data.OleDb
                     End While
                 End Using
             End Using
-            IO.File.WriteAllText(IO.Path.Combine(Connection.Folder, Name), kept.ToString(), Text.Encoding.Default)
+            IO.File.WriteAllText(IO.Path.Combine(Connection.Folder, Name), kept.ToString())
         End Sub
     End Class
 End Namespace

@@ -82,7 +82,8 @@ Module App
         WaitFor(Function()
                     CloseDialogs()
                     d = Application.OpenForms.OfType(Of T).FirstOrDefault()
-                    Return d IsNot Nothing AndAlso d.IsHandleCreated AndAlso d.Visible
+                    ' Shown comes once Load has ended (Mono's form is visible before).
+                    Return d IsNot Nothing AndAlso CBool(GetType(Form).GetField("shown_raised", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(d))
                 End Function)
         Return d
     End Function

@@ -1,7 +1,7 @@
 
 Public Class OptionsTests
     Private Shared Function OpenOptions(ByVal main As Global.ATarget.ATarget) As DlgVolby
-        main.BeginInvoke(New MethodInvoker(Sub() CallForm(main, "VolbyToolStripMenuItem_Click", main.MenuOptions, EventArgs.Empty)))
+        main.BeginInvoke(New MethodInvoker(AddressOf main.MenuOptions.PerformClick))
         Return App.Dialog(Of DlgVolby)()
     End Function
 

@@ -25,6 +25,42 @@ Public Class SavingTests
         Return conn
     End Function
 
+    Private Shared Function OpenViewer(ByVal main As Global.ATarget.ATarget) As DlgViewer
+        main.BeginInvoke(New MethodInvoker(AddressOf main.MenuViewer.PerformClick))
+        Return App.Dialog(Of DlgViewer)()
+    End Function
+
+    '''<summary>The rounds of the first session in the viewer's tree, and the rows of its grid.</summary>
+    Private Shared Function Shown(ByVal viewer As DlgViewer) As String
+        Return OnForm(viewer, Function()
+                                  Dim n = viewer.tvSeznam.Nodes
+                                  For i = 1 To 3
+                                      If n.Count = 0 Then Return ""
+                                      n = n(0).Nodes
+                                  Next
+                                  Return String.Join(",", n.Cast(Of TreeNode).Select(Function(r) r.Tag)) & " rows " & viewer.TabZasahy.Rows.Count
+                              End Function)
+    End Function
+
+    '''<summary>
+    ''' In the viewer: day, place, session and both rounds (the session chosen, as it has two
+    ''' rounds); the second round chosen shows its hit; deleted (Yes), the first round is left and
+    ''' the grid emptied.
+    '''</summary>
+    Private Shared Sub ViewAndDeleteSecondRound(ByVal main As Global.ATarget.ATarget)
+        Dim viewer = OpenViewer(main)
+        WaitFor(Function() Shown(viewer) = "1,2 rows 0")
+        OnForm(viewer, Sub() viewer.tvSeznam.SelectedNode = viewer.tvSeznam.Nodes(0).Nodes(0).Nodes(0).Nodes(1))
+        Assert.Equal("1,2 rows 1", Shown(viewer))
+        App.Raise(viewer.tvSeznam, "OnEnter", EventArgs.Empty)
+        viewer.BeginInvoke(New MethodInvoker(AddressOf viewer.MenuViewerDeleteSelDB.PerformClick))
+        WaitFor(Function()
+                App.CloseDialogs()
+                Return Shown(viewer) = "1 rows 0"
+                End Function)
+        OnForm(viewer, Sub() viewer.Close())
+    End Sub
+
     <Fact>
     Sub CreateMDBFileMakesTheTablesAndAMissingColumnIsAdded()
         Dim mdb = Path.Combine(App.Folder, "new.mdb")
@@ -46,7 +82,7 @@ Public Class SavingTests
     End Sub
 
     <Fact>
-    Sub InACompetitionTheSaveThreadWritesEachHitToTheMdb()
+    Sub TheSaveThreadWritesEachHitToTheMdbAndTheViewerShowsAndDeletesARound()
         Dim mdb = Path.Combine(App.Folder, "hits.mdb")
         File.Delete(mdb)
         Dim dev As Process = Nothing
@@ -55,6 +91,7 @@ Public Class SavingTests
             ShootTwoRounds(main)
             ' The save thread writes the queued hits, then drops the queue.
             WaitFor(Function() Queue(main) Is Nothing)
+            ViewAndDeleteSecondRound(main)
         Finally
             App.Stop(main)
             dev.Kill()
@@ -62,12 +99,12 @@ Public Class SavingTests
         Dim hits As New DataTable()
         Dim adapter = Activator.CreateInstance(GetType(Global.ATarget.ATarget).Assembly.GetType("System.Data.OleDb.OleDbDataAdapter"), "SELECT Round, LineNum, Points, Hit, X, ActTime FROM Hits ORDER BY ID", Connect(mdb))
         adapter.Fill(hits)
-        Assert.Equal({"1 1 10 1 159", "1 2 9 1 175", "2 3 2.125 0 230"}, hits.Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray.Take(5))))
+        Assert.Equal({"1 1 10 1 159", "1 2 9 1 175"}, hits.Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray.Take(5))))
         Assert.Equal(Date.Today, CDate(hits.Rows(0)("ActTime")).Date)
     End Sub
 
     <Fact>
-    Sub AtStartTheQueuedHitsAreSavedToATextFileWithItsSchemaAndTargetConfiguration()
+    Sub AtStartTheQueuedHitsAreSavedToATextFileThatTheViewerShowsAndDeletesARoundFrom()
         Dim txt = Path.Combine(App.Folder, "txt", "hits.txt")
         If Directory.Exists(Path.GetDirectoryName(txt)) Then Directory.Delete(Path.GetDirectoryName(txt), True)
         Dim dev As Process = Nothing
@@ -90,12 +127,14 @@ Public Class SavingTests
             App.Stop(main)
             dev.Kill()
         End Try
-        ' Through the text driver: the file is a table typed by schema.ini.
-        Dim hits As New DataTable()
-        Dim conn = Activator.CreateInstance(GetType(Global.ATarget.ATarget).Assembly.GetType("System.Data.OleDb.OleDbConnection"), "Data Source=" & Path.GetDirectoryName(txt) & ";Extended Properties=""Text;HDR=Yes;FMT=Delimited""")
-        Dim adapter = Activator.CreateInstance(GetType(Global.ATarget.ATarget).Assembly.GetType("System.Data.OleDb.OleDbDataAdapter"), "SELECT ID, Round, Points FROM hits.txt WHERE Round=2", conn)
-        adapter.Fill(hits)
-        Assert.Equal("3 2 2.125", String.Join(" ", hits.Rows(0).ItemArray))
+        ' The viewer reads the file through the text driver.
+        main = App.Start("UkladatTXTData=1", "TXTFile=" & txt)
+        Try
+            ViewAndDeleteSecondRound(main)
+        Finally
+            App.Stop(main)
+        End Try
+        Assert.Equal(3, File.ReadAllLines(txt).Length)
         Assert.Contains("1" & vbTab & "treninkovy.png" & vbTab, File.ReadAllText(Path.Combine(App.Folder, "txt", "hits_TargetConf.txt")))
     End Sub
 End Class
