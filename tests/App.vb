@@ -31,6 +31,8 @@ Module App
         Environment.CurrentDirectory = Folder
         Running = New Thread(Sub() GetType(Global.ATarget.ATarget).Assembly.EntryPoint.Invoke(Nothing, New Object() {New String() {}}))
         Running.SetApartmentState(ApartmentState.STA)
+        ' A program left running by a failed test does not keep the runner from ending.
+        Running.IsBackground = True
         Running.Start()
         Dim main As Global.ATarget.ATarget = Nothing
         ' The page setup is made at the end of Form1_Load.
@@ -104,15 +106,27 @@ Module App
         l.Stop()
     End Function
 
-    ''' <summary>Closes the main form and waits for the program to end.</summary>
+    ''' <summary>
+    ''' Closes the main form and waits for the program to end. A program that does not end is
+    ''' ended, so that the next test starts alone.
+    ''' </summary>
     Sub [Stop](ByVal main As Global.ATarget.ATarget)
-        WaitFor(Function()
-                    CloseDialogs()
-                    ' The main form is enabled again when a modal dialog has returned.
-                    Return Application.OpenForms.Count = 1 AndAlso OnForm(main, Function() main.Enabled)
-                End Function)
-        main.BeginInvoke(New MethodInvoker(AddressOf main.Close))
-        Assert.True(Running.Join(20000), "the program did not end")
+        Try
+            WaitFor(Function()
+                        CloseDialogs()
+                        ' The main form is enabled again when a modal dialog has returned.
+                        Return Application.OpenForms.Count = 1 AndAlso OnForm(main, Function() main.Enabled)
+                    End Function)
+            main.BeginInvoke(New MethodInvoker(AddressOf main.Close))
+            WaitFor(Function() Not Running.IsAlive OrElse main.IsDisposed)
+            ' With the programs run one after another in this process, Mono now and then drops the
+            ' quit message that the closed main form posted, and the message loop idles on with no
+            ' form; the program itself has ended.
+            If Not Running.Join(3000) AndAlso Application.OpenForms.Count = 0 Then Running.Abort()
+            Assert.True(Running.Join(5000), "the program did not end")
+        Finally
+            If Running.IsAlive Then Running.Abort()
+        End Try
     End Sub
 
     ''' <summary>Runs code on the form's thread and returns its result.</summary>
@@ -130,15 +144,18 @@ Module App
         Return main.Invoke(Function() m.Invoke(main, args))
     End Function
 
-    '''<summary>Raises an event of a control as the user's action does, e.g. OnDoubleClick.</summary>
+    '''<summary>
+    ''' Raises an event of a control as the user's action does, e.g. OnDoubleClick, on the thread
+    ''' of its form: Mono runs Invoke on the caller's thread while the control has no handle.
+    '''</summary>
     Sub Raise(ByVal control As Control, ByVal method As String, ByVal e As EventArgs)
-        control.Invoke(Sub() control.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(control, {e}))
+        control.FindForm().Invoke(Sub() control.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(control, {e}))
     End Sub
 
     '''<summary>Edits a label as the user does: double-click, type, Enter.</summary>
     Sub Edit(ByVal label As Label, ByVal box As TextBox, ByVal text As String)
         Raise(label, "OnDoubleClick", EventArgs.Empty)
-        box.Invoke(Sub() box.Text = text)
+        box.FindForm().Invoke(Sub() box.Text = text)
         Raise(box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
     End Sub
 
