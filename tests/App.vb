@@ -122,10 +122,9 @@ Module App
             ' With the programs run one after another in this process, Mono now and then drops the
             ' quit message that the closed main form posted, and the message loop idles on with no
             ' form; the program itself has ended.
-            If Not Running.Join(3000) AndAlso Application.OpenForms.Count = 0 Then Running.Abort()
-            Assert.True(Running.Join(5000), "the program did not end")
+            Assert.True(Running.Join(3000) OrElse Application.OpenForms.Count = 0, "the program did not end")
         Finally
-            If Running.IsAlive Then Running.Abort()
+            If Running.IsAlive Then Running.Abort() : Running.Join(5000)
         End Try
     End Sub
 

@@ -25,11 +25,6 @@ Public Class SavingTests
         Return conn
     End Function
 
-    Private Shared Function OpenViewer(ByVal main As Global.ATarget.ATarget) As DlgViewer
-        main.BeginInvoke(New MethodInvoker(AddressOf main.MenuViewer.PerformClick))
-        Return App.Dialog(Of DlgViewer)()
-    End Function
-
     '''<summary>The rounds of the first session in the viewer's tree, and the rows of its grid.</summary>
     Private Shared Function Shown(ByVal viewer As DlgViewer) As String
         Return OnForm(viewer, Function()
@@ -48,7 +43,8 @@ Public Class SavingTests
     ''' the grid emptied.
     '''</summary>
     Private Shared Sub ViewAndDeleteSecondRound(ByVal main As Global.ATarget.ATarget)
-        Dim viewer = OpenViewer(main)
+        main.BeginInvoke(New MethodInvoker(AddressOf main.MenuViewer.PerformClick))
+        Dim viewer = App.Dialog(Of DlgViewer)()
         WaitFor(Function() Shown(viewer) = "1,2 rows 0")
         OnForm(viewer, Sub() viewer.tvSeznam.SelectedNode = viewer.tvSeznam.Nodes(0).Nodes(0).Nodes(0).Nodes(1))
         Assert.Equal("1,2 rows 1", Shown(viewer))
