@@ -423,7 +423,7 @@ Partial Public Class ATarget
 
         lblPoint.Top = panelKolo.Top
         lblPoint.Left = DELKA1
-        lblPoint.Height = panelAdresaTerce.Height
+        lblPoint.Height = Math.Max(panelAdresaTerce.Height, lblPoint.PreferredHeight)
         lblPoint.Width = ClientSize.Width - DELKA1
 
         LEDPanel.Top = panelKolo.Top + panelKolo.Height + RectMezer
@@ -504,7 +504,6 @@ Partial Public Class ATarget
             If AA <> LANG_ID Then
                 LNG.LoadResStrings(Me, LANG_ID)
                 LoadMenuResString()
-                LoadTabResString()
             End If
 
             NastavPriorituProgramu(AppPrio)
@@ -526,6 +525,8 @@ Partial Public Class ATarget
                     TabZasahy.Columns.Remove("Col7")
                 End If
             End If
+            ' The captions follow the columns just added or removed.
+            If AA <> LANG_ID Then LoadTabResString()
 
             ' The worker threads are stopped before the connection is closed, then the target
             ' search starts again on the chosen transport.

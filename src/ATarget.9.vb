@@ -244,7 +244,11 @@ Partial Public Class ATarget
         MyPrintDocument.DefaultPageSettings.Margins.Bottom = MyPageSetupDialog.PageSettings.Margins.Bottom
 
         dlg.Document = MyPrintDocument
+        ' The preview leaves its own controller on the document; the old one is put back so that
+        ' a later print reaches the printer.
+        Dim controller As System.Drawing.Printing.PrintController = MyPrintDocument.PrintController
         dlg.ShowDialog()
+        MyPrintDocument.PrintController = controller
     End Sub
 
     Private Sub menuDoPrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles menuDoPrint.Click

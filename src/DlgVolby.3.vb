@@ -165,9 +165,9 @@ Partial Public Class DlgVolby
           MainForm.SOUND_DIR, _
           Microsoft.VisualBasic.FileIO.SearchOption.SearchTopLevelOnly, "*.wav")
 
-                ' Only the part after the last backslash is kept. That bare file name is what
-                ' SOUND_ZASAH is compared with.
-                strings = strZaznam.Split("\")
+                ' Only the part after the last backslash or slash is kept. That bare file name is
+                ' what SOUND_ZASAH is compared with.
+                strings = strZaznam.Split("\"c, "/"c)
                 cbZasahPachatele.Items.Add(strings(strings.Length - 1).ToString())
             Next
 

@@ -52,7 +52,7 @@ Module App
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             If Not f.IsHandleCreated OrElse Not f.Visible OrElse Answered.Contains(f) Then Continue For
             Dim search = TryCast(f, Global.ATarget.DlgFindTarget)
-            If search Is Nothing AndAlso f.GetType().Assembly Is GetType(Form).Assembly Then
+            If search Is Nothing AndAlso f.GetType().Name = "MessageBoxForm" Then
                 Dim first = f.Controls.OfType(Of Button).OrderBy(Function(b) b.Left).First()
                 Answered.Add(f)
                 Note(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f))
@@ -114,15 +114,16 @@ Module App
         Try
             WaitFor(Function()
                         CloseDialogs()
-                        ' The main form is enabled again when a modal dialog has returned.
-                        Return Application.OpenForms.Count = 1 AndAlso OnForm(main, Function() main.Enabled)
+                        ' The main form is enabled again when a modal dialog has returned. Mono
+                        ' leaves a preview's status dialog among the open forms, hidden.
+                        Return Application.OpenForms.Cast(Of Form).Count(Function(f) f.Visible) = 1 AndAlso OnForm(main, Function() main.Enabled)
                     End Function)
             main.BeginInvoke(New MethodInvoker(AddressOf main.Close))
             WaitFor(Function() Not Running.IsAlive OrElse main.IsDisposed)
             ' With the programs run one after another in this process, Mono now and then drops the
             ' quit message that the closed main form posted, and the message loop idles on with no
             ' form; the program itself has ended.
-            Assert.True(Running.Join(3000) OrElse Application.OpenForms.Count = 0, "the program did not end")
+            Assert.True(Running.Join(3000) OrElse Not Application.OpenForms.Cast(Of Form).Any(Function(f) f.Visible), "the program did not end")
         Finally
             If Running.IsAlive Then Running.Abort() : Running.Join(5000)
         End Try

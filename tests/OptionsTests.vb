@@ -1,6 +1,6 @@
 
 Public Class OptionsTests
-    Private Shared Function OpenOptions(ByVal main As Global.ATarget.ATarget) As DlgVolby
+    Friend Shared Function OpenOptions(ByVal main As Global.ATarget.ATarget) As DlgVolby
         main.BeginInvoke(New MethodInvoker(AddressOf main.MenuOptions.PerformClick))
         Return App.Dialog(Of DlgVolby)()
     End Function
@@ -16,6 +16,7 @@ Public Class OptionsTests
             Dim dlg = OpenOptions(main)
             OnForm(dlg, Sub()
                             dlg.cbLanguage.SelectedIndex = 1
+                            dlg.chbPomocneVypisySouradnice.Checked = True
                             dlg.chbShooterName.Checked = True
                             dlg.txtPrumNaboje.Text = "5.5"
                             dlg.rbTCPComm.Checked = True
@@ -40,6 +41,10 @@ Public Class OptionsTests
             Assert.Equal(Tuple.Create(2, 5.5, "TCP", 1, 30, 1, 1),
                          Tuple.Create(main.LANG_ID, main.Prumer_naboje, main.KOMUNIKACE, main.MODE, main.CAS1, main.TimeServer, main.UkladatTXTData))
             Assert.Equal("&File", OnForm(main, Function() main.MenuFile.Text))
+            ' The new language and the coordinate columns in one OK: all eight captions, no error.
+            Assert.Equal({"Row", "Hit", "Score", "Time between hits", "Hit time", "Gun number", "Hit X", "Hit Y"},
+                         OnForm(main, Function() main.TabZasahy.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText).ToArray()))
+            Assert.DoesNotContain(App.Shown, Function(t) t.StartsWith("Error in"))
             Assert.True(File.Exists(txt))
         Finally
             App.Stop(main)

@@ -17,6 +17,8 @@ Public Class TargetTests
             Assert.StartsWith("3|Nezásah|2.", rows(2))
             Assert.EndsWith("|-", rows(2))
             Assert.StartsWith("2.", OnForm(main, Function() main.lblPoint.Text))
+            ' Mono's label draws no text in less than one line's height.
+            Assert.True(OnForm(main, Function() main.lblPoint.Height >= main.lblPoint.PreferredHeight))
         Finally
             App.Stop(main)
             dev.Kill()

@@ -4,17 +4,33 @@ Imports System.Drawing.Printing
 
 Public Class ToolsTests
     <Fact>
-    Sub SoundPlaysOnlyAWaveFileAndOnlyWhileSoundIsOn()
-        Dim main = App.Start()
+    Sub OptionsListTheSavedSoundThatPlaysOnlyAsAWaveFileAndOnlyWhileSoundIsOn()
+        Dim log = Path.Combine(App.Folder, "atarget.log")
+        File.Delete(log)
+        Dim port = App.FreePort()
+        Dim dev = App.Device("", "-p " & port)
+        Dim main = App.Start("Diag=1", "Komunikace=TCP", "IP=127.0.0.1", "IPPort=" & port)
         Try
-            Dim wav = main.SOUND_DIR & "\" & main.SOUND_ZASAH
+            ' The sound list holds the bare file names, the saved one selected; its test button
+            ' plays that file, and so does a hit after OK.
+            Dim dlg = OptionsTests.OpenOptions(main)
+            Assert.Equal("zasah.wav", OnForm(dlg, Function() dlg.cbZasahPachatele.SelectedItem))
+            Dim wav = main.SOUND_DIR & "\" & OnForm(dlg, Function() dlg.cbZasahPachatele.Text)
             Assert.True(OnForm(main, Function() main.PrehrajZvuk(wav, 1)))
+            dlg.BeginInvoke(New MethodInvoker(AddressOf dlg.OK_Button.PerformClick))
+            WaitFor(Function()
+                        App.CloseDialogs()
+                        Return dlg.IsDisposed
+                    End Function)
+            CallForm(main, "PridejZasah", 159, 159, 1, 64)
+            WaitFor(Function() File.Exists(log) AndAlso File.ReadAllText(log).Contains("Prehravam..."))
             Assert.False(OnForm(main, Function() main.PrehrajZvuk(main.SOUND_DIR & "\missing.wav", 1)))
             Assert.False(OnForm(main, Function() main.PrehrajZvuk(main.SOUND_DIR & "\lang.txt", 1)))
             main.ZVUK_POVOLEN = 0
             Assert.False(OnForm(main, Function() main.PrehrajZvuk(wav, 1)))
         Finally
             App.Stop(main)
+            dev.Kill()
         End Try
     End Sub
 
@@ -69,7 +85,7 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Sub PrintingDrawsTheSampleTemplateWithTheHits()
+    Sub PrintingDrawsTheSampleTemplateWithTheHitsAndAPrintAfterAPreviewReachesThePrinter()
         Dim main = App.Start("PrintTemplate=vzor.prn", "LastName=Jan Novak")
         Try
             App.CallForm(main, "PridejZasah", 159, 159, 1, -1)
@@ -87,6 +103,22 @@ Public Class ToolsTests
             For Each box In {New Rectangle(50, 20, 700, 40), New Rectangle(50, 70, 700, 30), New Rectangle(50, 630, 340, 30), New Rectangle(410, 630, 340, 30), New Rectangle(50, 670, 700, 30)}
                 Assert.True(Enumerable.Range(box.Left, box.Width).Any(Function(x) Enumerable.Range(box.Top, box.Height).Any(Function(y) page.GetPixel(x, y).R < 100)), box.ToString())
             Next
+            ' A preview, closed, then a print with the printer dialog's OK: a new job for the printer
+            ' (CUPS numbers its jobs, e.g. "PDF-12 root 28672 ...").
+            Dim lastJob = Function() Process.Start(New ProcessStartInfo("lpstat", "-W all -o") With {.UseShellExecute = False, .RedirectStandardOutput = True}).StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) CInt(l.Split(" "c)(0).Split("-"c).Last())).DefaultIfEmpty(0).Max()
+            Dim before = lastJob()
+            main.BeginInvoke(New MethodInvoker(AddressOf main.menuPrintPreview.PerformClick))
+            Dim preview = App.Dialog(Of PrintPreviewDialog)()
+            ' Closed once the preview has drawn its page, as by a user; the menu's handler then
+            ' ends, and the document is the printer's again.
+            WaitFor(Function() main.MyPrintDocument.PrintController.IsPreview)
+            preview.BeginInvoke(New MethodInvoker(AddressOf preview.Close))
+            WaitFor(Function() Not main.MyPrintDocument.PrintController.IsPreview)
+            main.BeginInvoke(New MethodInvoker(AddressOf main.menuDoPrint.PerformClick))
+            Dim printer = CType(GetType(CommonDialog).GetField("form", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(main.MyPrintDialog), Form)
+            WaitFor(Function() printer.Visible)
+            printer.BeginInvoke(New MethodInvoker(AddressOf printer.AcceptButton.PerformClick))
+            WaitFor(Function() lastJob() > before)
         Finally
             App.Stop(main)
         End Try
