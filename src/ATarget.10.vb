@@ -139,6 +139,8 @@ Partial Public Class ATarget
                 e.FillEllipse(myBrush, xx + startx, yy + starty, velikost_rany, velikost_rany)
                 e.DrawEllipse(myBorder, xx + startx, yy + starty, velikost_rany, velikost_rany)
             Next
+            myBrush.Dispose()
+            myBorder.Dispose()
             akt = 8
         Catch ex As Exception
             MessageBox.Show(LNG.LoadString("txtPrintHitsErr", "Chyba při tisku zásahů!", LANG_ID) & vbNewLine & vbNewLine & ex.Message.ToString, LNG.LoadString("ATarget", "ATarget", LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Hand)
@@ -162,6 +164,7 @@ Partial Public Class ATarget
         Try
             Dim terc As System.Drawing.Image = System.Drawing.Image.FromFile(img_name.Replace("\"c, IO.Path.DirectorySeparatorChar))
             e.DrawImage(terc, startx, starty, sirka_terce, vyska_terce)
+            terc.Dispose()
         Catch ex As Exception
             MessageBox.Show(LNG.LoadString("txtPrintTargetErr", "Chyba při tisku terče!", LANG_ID) & vbNewLine & vbNewLine & ex.Message.ToString, LNG.LoadString("ATarget", "ATarget", LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Hand)
         End Try
@@ -280,7 +283,8 @@ Partial Public Class ATarget
             Dim dest As New StringBuilder(260) ' MAX_PATH
             Dim attr As Int32 = 16 ' FILE_ATTRIBUTE_DIRECTORY
             Dim retVal As Boolean = PathRelativePathTo(dest, path, attr, cesta, attr)
-            PrintTemplate = dest.ToString
+            ' Where no relative path exists, e.g. on another drive, the full path is kept.
+            PrintTemplate = If(retVal, dest.ToString, cesta)
             WriteToIni("PrintTemplate", PrintTemplate)
         End If
 

@@ -14,14 +14,15 @@ Partial Public Class ATarget
         Dim sound_data() As Byte = Nothing
         Try
             If System.IO.File.Exists(path) Then
-                Dim Stream As New FileStream(path, FileMode.Open, FileAccess.Read, FileShare.Read)
-                Dim sound_length As Long = Stream.Length
-                ReDim Preserve sound_data(sound_length)
-                ' CInt throws for a file longer than the Integer range, and the Catch turns that
-                ' into a Nothing result.
-                Dim count As Long = Stream.Read(sound_data, 0, CInt(sound_length))
-                Stream.Close()
-                Return sound_data
+                Using Stream As New FileStream(path, FileMode.Open, FileAccess.Read, FileShare.Read)
+                    Dim sound_length As Long = Stream.Length
+                    ReDim Preserve sound_data(sound_length - 1)
+                    ' CInt throws for a file longer than the Integer range, and the Catch turns that
+                    ' into a Nothing result.
+                    Dim count As Long = Stream.Read(sound_data, 0, CInt(sound_length))
+                    Stream.Close()
+                    Return sound_data
+                End Using
             End If
         Catch Ex As Exception
             Return Nothing

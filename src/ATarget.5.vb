@@ -581,6 +581,8 @@ Partial Public Class ATarget
             ZASAHYDB(i) = Nothing
 
         Catch ex As Exception
+            If Not IsNothing(fs) Then fs.Close()
+            tsLabel.Text = LNG.LoadString("ErrorInsertMDB", "Chyba při vkládání do databáze!", LANG_ID) & " " & ex.Message.ToString
         End Try
     End Sub
 #End Region

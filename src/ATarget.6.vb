@@ -24,10 +24,10 @@ Partial Public Class ATarget
     End Function
 
     ''' <summary>
-    ''' Moves the shot one pixel at a time until its score reaches cilBody. A positive posun steps x
-    ''' toward the centre, then y toward the centre; any other value steps outward. The quadrant is
-    ''' worked out again on each call. x_orig and y_orig are ByRef, so the caller gets the moved
-    ''' coordinates back.
+    ''' Moves the shot one pixel at a time until its score reaches cilBody, or, stepping outward,
+    ''' drops below it. A positive posun steps x toward the centre, then y toward the centre; any
+    ''' other value steps outward. The quadrant is worked out again on each call. x_orig and y_orig
+    ''' are ByRef, so the caller gets the moved coordinates back.
     ''' </summary>
     Private Function PosunoutSouradnice(ByRef x_orig As Integer, ByRef y_orig As Integer, ByRef cilBody As Double, ByVal posun As Integer) As Double
         Dim body1 As Double
@@ -87,10 +87,10 @@ Partial Public Class ATarget
 
             body1 = SpocitejBod(x_orig, y_orig)
 
-            If body1 > cilBody Then
+            If body1 >= cilBody Then
                 y_orig = y_orig + y_posun
                 body1 = SpocitejBod(x_orig, y_orig)
-                If body1 > cilBody Then
+                If body1 >= cilBody Then
                     Return PosunoutSouradnice(x_orig, y_orig, cilBody, posun)
                 Else
                     Return body1

@@ -77,6 +77,7 @@ Partial Public Class ATarget
             format.Alignment = StringAlignment.Center
 
             g.DrawString((m + 1).ToString, FontCisla, CernaBarva, rect, format)
+            format.Dispose()
         Next
         ' Right-hand labels mirror the left ones. The box starts at ring m's right edge, extends
         ' outward by half of (ring m minus ring m+1) in pixels, and is labelled m.
@@ -92,6 +93,7 @@ Partial Public Class ATarget
             Dim format As New StringFormat
             format.Alignment = StringAlignment.Center
             g.DrawString(m.ToString, FontCisla, CernaBarva, rect, format)
+            format.Dispose()
         Next
 
         ' sirka is not recomputed in these loops. It still holds the width from the last pass of
@@ -109,6 +111,7 @@ Partial Public Class ATarget
             Dim format As New StringFormat
             format.Alignment = StringAlignment.Center
             g.DrawString((m + 1).ToString, FontCisla, CernaBarva, rect, format)
+            format.Dispose()
         Next
 
         For m = 6 To 1 Step -1
@@ -122,6 +125,7 @@ Partial Public Class ATarget
             Dim format As New StringFormat
             format.Alignment = StringAlignment.Center
             g.DrawString(m.ToString, FontCisla, CernaBarva, rect, format)
+            format.Dispose()
         Next
 
         'Cisla v bilem kruhu
@@ -140,6 +144,7 @@ Partial Public Class ATarget
             format.Alignment = StringAlignment.Center
 
             g.DrawString((m + 1).ToString, FontCisla, BilaBarva, rect, format)
+            format.Dispose()
         Next
         For m = 8 To 7 Step -1
             PrumerKruhu = CInt(DELKA1 / (ROZMER_TERCE / PRESNOST / (KRUHY(m) / PRESNOST)))
@@ -156,6 +161,7 @@ Partial Public Class ATarget
             format.Alignment = StringAlignment.Center
 
             g.DrawString(m.ToString, FontCisla, BilaBarva, rect, format)
+            format.Dispose()
         Next
 
         For m = 6 To 7
@@ -170,6 +176,7 @@ Partial Public Class ATarget
             format.Alignment = StringAlignment.Center
 
             g.DrawString((m + 1).ToString, FontCisla, BilaBarva, rect, format)
+            format.Dispose()
         Next
         For m = 8 To 7 Step -1
             PrumerKruhu = CInt(DELKA1 / (ROZMER_TERCE / PRESNOST / (KRUHY(m) / PRESNOST)))
@@ -184,7 +191,12 @@ Partial Public Class ATarget
             format.Alignment = StringAlignment.Center
 
             g.DrawString(m.ToString, FontCisla, BilaBarva, rect, format)
+            format.Dispose()
         Next
+        CernyStet.Dispose()
+        CernaBarva.Dispose()
+        BilaBarva.Dispose()
+        FontCisla.Dispose()
 
     End Sub
 
@@ -297,6 +309,9 @@ Partial Public Class ATarget
                 g.FillEllipse(BarvaZasahuCervena, xx, yy, RectVel, RectVel)
 
             End If
+            ZasahCervenyStet.Dispose()
+            BarvaZasahuModra.Dispose()
+            BarvaZasahuCervena.Dispose()
             ErrCnt = 9
         Catch ex As Exception
             ' On any failure the step, sizes and last coordinates are logged and flushed at once,
@@ -323,7 +338,9 @@ Partial Public Class ATarget
 
         Try
             If Not IsNothing(obj.Image) Then
+                Dim old As Image = obj.Image
                 obj.Image = Nothing
+                old.Dispose()
             End If
             obj.Image = Image.FromFile(strimg.Replace("\"c, IO.Path.DirectorySeparatorChar))
             obj.SizeMode = PictureBoxSizeMode.StretchImage
@@ -372,6 +389,7 @@ Partial Public Class ATarget
                     End If
                     g = e.Graphics
                     g.DrawEllipse(dash, CInt(XX1), CInt(XX1), CInt(PrumerKruhu), CInt(PrumerKruhu))
+                    dash.Dispose()
                     Exit For
                 End If
             Next
@@ -384,6 +402,8 @@ Partial Public Class ATarget
         Dim bm As New Bitmap(img, Convert.ToInt32(pbWidth * size.Width), Convert.ToInt32(pbHeight * size.Height))
         Dim gr As Graphics = Graphics.FromImage(bm)
         gr.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+        gr.DrawImage(img, 0, 0, bm.Width, bm.Height)
+        gr.Dispose()
         Return bm
     End Function
 

@@ -458,8 +458,14 @@ Partial Public Class ATarget
 
         'if database not exists, create it
         If Not File.Exists(SAVE_MDB_FILE) Then
-            ' A missing file is created with all its tables before the first login update.
-            CreateMDBFile(SAVE_MDB_FILE, SAVE_MDW_FILE, SAVE_MDW_NAME, SAVE_MDW_PASS)
+            ' A missing file is created with all its tables before the first login update. A
+            ' failure is shown in the status bar and ends the login.
+            Try
+                CreateMDBFile(SAVE_MDB_FILE, SAVE_MDW_FILE, SAVE_MDW_NAME, SAVE_MDW_PASS)
+            Catch ex
+                tsLabel.Text = LNG.LoadString("CreateNewDBErr", "Nastala chyba při vytvoření nové databáze!", LANG_ID) & " " & ex.Message.ToString
+                Exit Sub
+            End Try
         End If
 
         OpenMdbConnection()
@@ -568,6 +574,7 @@ Partial Public Class ATarget
             ' only gets the missing tables and columns added below.
             If Not File.Exists(mdbfile) Then
                 cbIns.Create(strCreateConnect)
+                cbIns.ActiveConnection.Close()
                 cbIns = Nothing
             End If
 
@@ -618,7 +625,7 @@ Partial Public Class ATarget
 
                 'Pokud jsou vyuzity nove prvky v databazi, tak na nich provedu zmenu, pokud jeste neexistuji.
                 KontrolaSloupceMDB(myCN, "Shooters", "ID", "ALTER TABLE Shooters ADD ID int not null primary key")
-                KontrolaSloupceMDB(myCN, "Shooters", "Shooters", "ALTER TABLE Shooters ADD ShootPlace int default 0")
+                KontrolaSloupceMDB(myCN, "Shooters", "ShootPlace", "ALTER TABLE Shooters ADD ShootPlace int default 0")
                 KontrolaSloupceMDB(myCN, "Shooters", "TargetAdd", "ALTER TABLE Shooters ADD TargetAdd int default 0")
                 KontrolaSloupceMDB(myCN, "Shooters", "LoginTime", "ALTER TABLE Shooters ADD LoginTime datetime")
                 KontrolaSloupceMDB(myCN, "Shooters", "ShootName", "ALTER TABLE Shooters ADD ShootName varchar(50) default """"")
@@ -667,9 +674,10 @@ Partial Public Class ATarget
             Invoke(sgSetCurs, New Object() {Me, cCurs})
 
         Catch ex
-            ' Exceptions are not rethrown. The catch only restores the cursor, so the caller gets
-            ' no result.
+            ' The cursor is restored and the exception passed on, so the caller learns that the
+            ' database is missing or incomplete.
             Invoke(sgSetCurs, New Object() {Me, cCurs})
+            Throw
         End Try
 
     End Sub

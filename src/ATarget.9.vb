@@ -67,6 +67,8 @@ Partial Public Class ATarget
     ''' the error); otherwise returns True.
     ''' </summary>
     Public Function UlozKonfTerce(ByVal savefile As String, ByVal velikosttercu As String) As Boolean
+        Dim con As OleDbConnection = Nothing
+        Dim fs As FileStream = Nothing
         Try
             Dim sPath As String = Path.GetDirectoryName(savefile)
             If Not Directory.Exists(sPath) Then
@@ -91,7 +93,7 @@ Partial Public Class ATarget
                     conStr = "Provider =Microsoft.Jet.OLEDB.4.0;Data Source=" & savefile & ";Mode=Share Deny None;User ID=" & SAVE_MDW_NAME & ";Password=" & SAVE_MDW_PASS & ";"
                 End If
 
-                Dim con As OleDbConnection = New OleDbConnection(conStr)
+                con = New OleDbConnection(conStr)
                 con.Open()
                 If Not IsNothing(con) Then
                     ' TargetConf is kept to one row. If any row exists, every row with ID>0 is
@@ -123,7 +125,7 @@ Partial Public Class ATarget
                     Dim cmd As OleDbCommand = New OleDbCommand(sql, con)
                     ' The image is read from IMG_DIR and stored as bytes. The array length equals
                     ' the file length, so an empty file gives an empty array.
-                    Dim fs As FileStream = New FileStream(IMG_DIR & "\" & TercImgFile, FileMode.Open, FileAccess.Read, FileShare.Read)
+                    fs = New FileStream(IMG_DIR & "\" & TercImgFile, FileMode.Open, FileAccess.Read, FileShare.Read)
                     Dim data(CInt(fs.Length - 1)) As Byte
                     fs.Read(data, 0, data.Length)
                     ' OLE DB binds "?" placeholders by position, not by name, so TImage must be
@@ -165,7 +167,10 @@ Partial Public Class ATarget
 
             Return True
         Catch ex As Exception
-            ' In text mode, a failure in the image copy leaves the new _TargetConf.txt in place.
+            ' The database and the image file are closed. In text mode, a failure in the image copy
+            ' leaves the new _TargetConf.txt in place.
+            If Not IsNothing(con) Then con.Close()
+            If Not IsNothing(fs) Then fs.Close()
             MessageBox.Show(LNG.LoadString("SaveTargetConfErr", "Nastala chyba při ukládání konfigurace terče do databáze!", LANG_ID) & vbNewLine & vbNewLine & ex.Message.ToString(), LNG.LoadString("ATarget", "ATarget", LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
@@ -249,6 +254,7 @@ Partial Public Class ATarget
         Dim controller As System.Drawing.Printing.PrintController = MyPrintDocument.PrintController
         dlg.ShowDialog()
         MyPrintDocument.PrintController = controller
+        dlg.Dispose()
     End Sub
 
     Private Sub menuDoPrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles menuDoPrint.Click
@@ -387,9 +393,9 @@ Partial Public Class ATarget
 
         InitTiskDokumentu(pdoc)
 
-
+        Dim reader As XmlTextReader = Nothing
         Try
-            Dim reader As XmlTextReader = New XmlTextReader(PrintTemplate)
+            reader = New XmlTextReader(PrintTemplate)
             ' External DTDs and entities are not fetched while reading the template.
             reader.XmlResolver = Nothing
             Dim TercImage As String = ""
@@ -710,6 +716,8 @@ Partial Public Class ATarget
         Catch ex As Exception
             ' An error stops the rest of the template; elements already drawn stay on the page.
             MessageBox.Show(LNG.LoadString("PrintTargetErr", "Chyba v konfiguračním souboru pro tisk!", LANG_ID) & vbNewLine & vbNewLine & ex.Message.ToString(), LNG.LoadString("ATarget", "ATarget", LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If Not IsNothing(reader) Then reader.Close()
         End Try
 
     End Sub

@@ -182,7 +182,7 @@ Partial Public Class ATarget
     <DllImport("Aptarget.dll", EntryPoint:="VysliIPDotazAdresa")> _
     Public Shared Function VysliIPDotazAdresa() As Int32
     End Function
-    <DllImport("Astarget.dll", EntryPoint:="KontrolaAdresyTerce")> _
+    <DllImport("Aptarget.dll", EntryPoint:="KontrolaAdresyTerce")> _
     Public Shared Function KontrolaAdresyTerce(ByVal adresa As Int32) As Int32
     End Function
     <DllImport("Aptarget.dll", EntryPoint:="WriteLogBuff")> _
@@ -196,8 +196,8 @@ Partial Public Class ATarget
     ''' memory, and the String form is for a name. A Declare statement passes String as ANSI by
     ''' default, which matches the "A" alias.
     ''' </summary>
-    Private Declare Function sndPlaySound Lib "winmm.dll" Alias "sndPlaySoundA" (ByVal lpszSoundName As Byte(), ByVal uFlags As Long) As Long
-    Private Declare Function sndPlaySound Lib "winmm.dll" Alias "sndPlaySoundA" (ByVal lpszSoundName As String, ByVal uFlags As Long) As Long
+    Private Declare Function sndPlaySound Lib "winmm.dll" Alias "sndPlaySoundA" (ByVal lpszSoundName As Byte(), ByVal uFlags As Integer) As Integer
+    Private Declare Function sndPlaySound Lib "winmm.dll" Alias "sndPlaySoundA" (ByVal lpszSoundName As String, ByVal uFlags As Integer) As Integer
     Const sndAsync As Integer = &H1 ' play asynchronously 
     Const sndSync As Integer = &H0 ' play synchronously (default) 
     Const sndNoDef As Integer = &H2 ' silence not default, if sound not found 

@@ -95,8 +95,14 @@ Public Class Daytime
                     c.Close()
                     c = Nothing
                 Catch e As Exception
-                    ' Any client failure ends the loop and the whole server.
-                    UKONCIT_VLAKNO_LISTENER = True
+                    ' A client that fails, e.g. one gone before its reply, is dropped and the
+                    ' server goes on; a failed accept (the listener stopped) ends the loop.
+                    If IsNothing(c) Then
+                        UKONCIT_VLAKNO_LISTENER = True
+                    Else
+                        c.Close()
+                        c = Nothing
+                    End If
                 End Try
             End While
             VLAKNO_LISTENER_UKONCENO = True
@@ -145,9 +151,9 @@ Public Class Daytime
 
     'pre prepocet DateTime hodnoty
     Private Shared Function JulianDate() As Long
-        ' Day count from 17 Nov 1858, e.g. 1 Jan 2000 gives 51544.
+        ' Day count of the UTC date from 17 Nov 1858, e.g. 1 Jan 2000 gives 51544.
         Dim date0 As New Date(1858, 11, 17)
-        Dim dat As Date = Now
+        Dim dat As Date = Date.UtcNow
         Dim days As Long = DateDiff(DateInterval.Day, date0, dat, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
         Return days
     End Function
@@ -196,24 +202,29 @@ Public Class Daytime
             Return Nothing
         End If
 
-        If Not cas.Substring(38, 9) = "UTC(NIST)" Then Return Nothing
+        ' A reply that is too short or not in this layout is a failure too.
+        Try
+            If Not cas.Substring(38, 9) = "UTC(NIST)" Then Return Nothing
 
-        Dim datum As Integer = Int32.Parse(cas.Substring(1, 5))
-        Dim rok As Integer = Int32.Parse(cas.Substring(7, 2))
-        Dim mesiac As Integer = Int32.Parse(cas.Substring(10, 2))
-        Dim den As Integer = Int32.Parse(cas.Substring(13, 2))
-        Dim hod As Integer = Int32.Parse(cas.Substring(16, 2))
-        Dim min As Integer = Int32.Parse(cas.Substring(19, 2))
-        Dim sek As Integer = Int32.Parse(cas.Substring(22, 2))
-        Dim ms As Integer = Int32.Parse(cas.Substring(32, 3))
+            Dim datum As Integer = Int32.Parse(cas.Substring(1, 5))
+            Dim rok As Integer = Int32.Parse(cas.Substring(7, 2))
+            Dim mesiac As Integer = Int32.Parse(cas.Substring(10, 2))
+            Dim den As Integer = Int32.Parse(cas.Substring(13, 2))
+            Dim hod As Integer = Int32.Parse(cas.Substring(16, 2))
+            Dim min As Integer = Int32.Parse(cas.Substring(19, 2))
+            Dim sek As Integer = Int32.Parse(cas.Substring(22, 2))
+            Dim ms As Integer = Int32.Parse(cas.Substring(32, 3))
 
-        ' Days before 1 Jan 1900 are rejected.
-        If datum < 15020 Then Return Nothing
+            ' Days before 1 Jan 1900 are rejected.
+            If datum < 15020 Then Return Nothing
 
-        ' The day count chooses the century, e.g. year "24" with day 60000 gives 2024.
-        If datum > 51544 Then rok += 2000 Else rok += 1900
+            ' The day count chooses the century, e.g. year "24" with day 60000 gives 2024.
+            If datum > 51544 Then rok += 2000 Else rok += 1900
 
-        Return New DateTime(rok, mesiac, den, hod, min, sek, ms)
+            Return New DateTime(rok, mesiac, den, hod, min, sek, ms)
+        Catch ex As Exception
+            Return Nothing
+        End Try
     End Function
 
     '******************************************************************

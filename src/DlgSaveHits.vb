@@ -34,7 +34,9 @@ Public Class DlgSaveHits
         base64Coding = Nothing
 
         ' Index 1 is MDB and index 2 is TXT. This follows the order in which DlgSaveHits_Load adds
-        ' the items.
+        ' the items. Only the chosen mode stays on; index 0 saves nothing.
+        MainForm.UkladatMDBData = 0
+        MainForm.UkladatTXTData = 0
         If cbUkladat.SelectedIndex = 1 Then
             MainForm.UkladatMDBData = 1
             ' Returning here sets no DialogResult, so the dialog stays open for another try.

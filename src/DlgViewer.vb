@@ -352,6 +352,9 @@ Public Class DlgViewer
             Vy = PomY - (PRUMER_VTERCI / 2)
             g.FillEllipse(sbr_vybrany_zasah, Vx, Vy, PRUMER_VTERCI, PRUMER_VTERCI)
         End If
+        pen1.Dispose()
+        solidbrush.Dispose()
+        sbr_vybrany_zasah.Dispose()
     End Sub
 
     Private Sub ResizeForm()
@@ -452,9 +455,9 @@ Public Class DlgViewer
         Dim sPripona As String
 
         Try
-            sPripona = Path.GetExtension(SAVE_DB_FILE)
-            ' Only all-lower or all-upper extensions are recognised. Any other spelling, such as
-            ' .Mdb, returns the function's default of 0, and callers then build no SQL.
+            ' The extension is compared in lower case, so .Mdb is an MDB file too. Any other
+            ' extension returns the function's default of 0, and callers then build no SQL.
+            sPripona = Path.GetExtension(SAVE_DB_FILE).ToLower()
             If sPripona = ".mdb" Or sPripona = ".MDB" Then
                 JeMDB_TXT = 1
                 Exit Function
@@ -1364,6 +1367,11 @@ dalsikolo:
 
             If dataset_sql.Rows.Count > 0 Then
                 TabOment_Zaznam1 = dataset_sql.Rows(0)
+                ' The picture of the database shown before is released.
+                If Not IsNothing(pbTarget.Image) Then
+                    pbTarget.Image.Dispose()
+                    pbTarget.Image = Nothing
+                End If
 
                 If type_db = 1 Then
                     ' In an Access database the picture is stored as bytes. Image.FromStream needs
@@ -1598,6 +1606,7 @@ dalsikolo:
                         pero.DashStyle = Drawing2D.DashStyle.DashDotDot
                     End If
                     e.Graphics.DrawEllipse(pero, CInt(kre_rozdil), CInt(kre_rozdil), CInt(kre_prumer), CInt(kre_prumer))
+                    pero.Dispose()
 
                     Exit For
                 End If
@@ -1724,7 +1733,7 @@ dalsikolo:
         Dim DB_TXT As DlgTXT
         Dim JmenoDB As DialogResult
 
-        VolbaDB = System.IO.Path.GetExtension(SAVE_DB_FILE)
+        VolbaDB = System.IO.Path.GetExtension(SAVE_DB_FILE).ToLower()
         ' A file with any other extension opens no dialog.
         If VolbaDB = ".mdb" Or VolbaDB = ".MDB" Then
             DB_MDB = New DlgMDB
@@ -1780,14 +1789,23 @@ dalsikolo:
         OpenFileDialog.FileName = ""
 
         If OpenFileDialog.ShowDialog() = DialogResult.OK Then
-            ' The old image is disposed first, because an image from Image.FromFile keeps its file
+            ' The new picture is loaded first; a file that is no image is reported and the old
+            ' picture stays.
+            Dim obrazek As Image
+            Try
+                obrazek = Image.FromFile(OpenFileDialog.FileName)
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, MainForm.LNG.LoadString("ATarget", "ATarget", MainForm.LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End Try
+            ' The old image is disposed, because an image from Image.FromFile keeps its file
             ' locked until disposed.
             If IsNothing(pbTarget.Image) = False Then
                 pbTarget.Image.Dispose()
                 pbTarget.Image = Nothing
             End If
             ' The new picture is only shown on screen. Nothing here writes it to the database.
-            pbTarget.Image = Image.FromFile(OpenFileDialog.FileName)
+            pbTarget.Image = obrazek
         End If
     End Sub
 
@@ -1812,6 +1830,7 @@ dalsikolo:
         Dim cur As Cursor ' kurzor
         Dim cmd As OleDbCommand
         Dim type_db As Integer
+        Dim KONNECT As OleDbConnection ' spojení s databází
 
         If MessageBox.Show(MainForm.LNG.LoadString("DeleteAllHits", _
         "Chcete opravdu vymazat všechny zásahy?", MainForm.LANG_ID), _
@@ -1821,7 +1840,6 @@ dalsikolo:
             cur = Me.Cursor
             Try
                 Me.Cursor = Cursors.WaitCursor
-                Dim KONNECT As OleDbConnection ' spojení s databází
                 Dim SQLVyraz As String
                 Dim Jmeno_Tabulky As String
 
@@ -1863,6 +1881,7 @@ dalsikolo:
                 MessageBox.Show(ex.Message, MainForm.LNG.LoadString("ErrorReadingDB", _
                 "Chyba při čtení databáze", MainForm.LANG_ID), MessageBoxButtons.OK, _
                 MessageBoxIcon.Error)
+                CloseMdbConnection(KONNECT)
                 cmd = Nothing
             Finally
                 Me.Cursor = cur
@@ -1902,6 +1921,7 @@ dalsikolo:
         Catch ex As Exception
             MessageBox.Show(ex.Message, MainForm.LNG.LoadString("ErrorReadingDB", _
            "Chyba při čtení databáze", MainForm.LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            CloseMdbConnection(KONNECT)
             cmd = Nothing
         End Try
 
@@ -1927,6 +1947,7 @@ dalsikolo:
         Catch ex As Exception
             MessageBox.Show(ex.Message, MainForm.LNG.LoadString("ErrorReadingDB", _
             "Chyba při čtení databáze", MainForm.LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            CloseMdbConnection(KONNECT)
             cmd = Nothing
         End Try
     End Sub
@@ -1949,6 +1970,7 @@ dalsikolo:
         Catch ex As Exception
             MessageBox.Show(ex.Message, MainForm.LNG.LoadString("ErrorReadingDB", _
             "Chyba při čtení databáze", MainForm.LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            CloseMdbConnection(KONNECT)
             cmd = Nothing
         End Try
     End Sub

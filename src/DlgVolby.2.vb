@@ -292,6 +292,7 @@ Partial Public Class DlgVolby
         If cbUkladat.SelectedIndex = 2 Then
             MainForm.UkladatTXTData = 1
             If MainForm.VytvorNovySouborVysledky(Me.txtTXTSaveFolder.Text) = False Then Exit Sub
+            If cbTarget.SelectedIndex < 0 Then Exit Sub
             If MainForm.UlozKonfTerce(Me.txtTXTSaveFolder.Text, VELIKOSTI_TERCU(Me.cbTarget.SelectedIndex)) = False Then Exit Sub
             MainForm.WriteToIni("UkladatTXTData", "1")
         Else

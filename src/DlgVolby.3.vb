@@ -525,7 +525,8 @@ Partial Public Class DlgVolby
         If Not IsNothing(NAZVY_TERCU) Then
 
             For i = 0 To NAZVY_TERCU.Length - 1
-                cbTarget.Items.Add(NAZVY_TERCU(i))
+                ' A target with no name is listed by its file name.
+                cbTarget.Items.Add(If(NAZVY_TERCU(i), SOUBORY_TERCU(i)))
             Next
         End If
 

@@ -5,8 +5,12 @@ Imports System.IO
 
 Namespace Global.ADOX
     Public Class Catalog
+        ''' <summary>The connection to the database that Create made, left open by it.</summary>
+        Public ActiveConnection As System.Data.OleDb.OleDbConnection
+
         ''' <summary>
-        ''' Makes the empty database file named by Data Source in the connection string.
+        ''' Makes the empty database file named by Data Source in the connection string, and opens
+        ''' it as the active connection.
         ''' </summary>
         Public Function Create(ByVal connectString As String) As Object
             For Each part As String In connectString.Split(";"c)
@@ -15,7 +19,9 @@ Namespace Global.ADOX
                     File.Create(kv(1).Trim()).Dispose()
                 End If
             Next
-            Return Nothing
+            ActiveConnection = New System.Data.OleDb.OleDbConnection(connectString)
+            ActiveConnection.Open()
+            Return ActiveConnection
         End Function
     End Class
 End Namespace

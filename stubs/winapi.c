@@ -166,7 +166,7 @@ int PathRelativePathTo(char *out, const char *from, int attrFrom, const char *to
 }
 
 /* The sound device: plays nothing, and answers TRUE only for a RIFF/WAVE image or file. */
-long sndPlaySoundA(const char *sound, long flags)
+int sndPlaySoundA(const char *sound, unsigned int flags)
 {
     char head[12], path[LINE_LEN];
     FILE *f;

@@ -29,6 +29,8 @@ Module App
     ''' </summary>
     Function Run() As Global.ATarget.ATarget
         Environment.CurrentDirectory = Folder
+        ' Mono may leave the main form of an ended program among the open forms.
+        Dim ended = Application.OpenForms.OfType(Of Global.ATarget.ATarget).ToArray()
         Running = New Thread(Sub() GetType(Global.ATarget.ATarget).Assembly.EntryPoint.Invoke(Nothing, New Object() {New String() {}}))
         Running.SetApartmentState(ApartmentState.STA)
         ' A program left running by a failed test does not keep the runner from ending.
@@ -38,7 +40,7 @@ Module App
         ' The page setup is made at the end of Form1_Load.
         WaitFor(Function()
                     CloseDialogs()
-                    main = Application.OpenForms.OfType(Of Global.ATarget.ATarget).FirstOrDefault()
+                    main = Application.OpenForms.OfType(Of Global.ATarget.ATarget).FirstOrDefault(Function(f) Not ended.Contains(f))
                     Return main IsNot Nothing AndAlso main.MyPageSetupDialog.PageSettings IsNot Nothing
                 End Function)
         Return main

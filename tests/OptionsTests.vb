@@ -57,6 +57,34 @@ Public Class OptionsTests
         Next
     End Sub
 
+    <Fact>
+    Sub AnUnnamedTargetIsListedByItsFileAndTextSavingWaitsForAChosenTarget()
+        Dim unnamed = Path.Combine(App.Folder, "unnamed.terc")
+        File.WriteAllText(unnamed, "<TERC imgfile=""treninkovy.png"" size=""170"" />")
+        Dim txt = Path.Combine(App.Folder, "options", "nontarget.txt")
+        Directory.CreateDirectory(Path.GetDirectoryName(txt))
+        ' The target file set by another path than the list's: no target is chosen in the list.
+        Dim main = App.Start("TercSoubor=./treninkovy.terc")
+        Try
+            Dim dlg = OpenOptions(main)
+            Assert.Contains("unnamed.terc", OnForm(dlg, Function() dlg.cbTarget.Items.Cast(Of String).ToArray()))
+            ' The Load handler went on past the target list to the languages.
+            Assert.Equal(-1, OnForm(dlg, Function() dlg.cbTarget.SelectedIndex))
+            Assert.True(OnForm(dlg, Function() dlg.cbLanguage.Items.Count) > 0)
+            OnForm(dlg, Sub()
+                            dlg.cbUkladat.SelectedIndex = 2
+                            dlg.txtTXTSaveFolder.Text = txt
+                            dlg.OK_Button.PerformClick()
+                        End Sub)
+            Assert.False(dlg.IsDisposed)
+            OnForm(dlg, Sub() dlg.Cancel_Button.PerformClick())
+            WaitFor(Function() dlg.IsDisposed)
+        Finally
+            App.Stop(main)
+            File.Delete(unnamed)
+        End Try
+    End Sub
+
     ''' <summary>Types the text into the box and leaves it: the box's Validating runs.</summary>
     Private Shared Function Refused(ByVal dlg As DlgVolby, ByVal box As TextBox, ByVal text As String) As String
         box.Text = text

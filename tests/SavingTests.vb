@@ -55,6 +55,7 @@ Public Class SavingTests
                 Return Shown(viewer) = "1 rows 0"
                 End Function)
         OnForm(viewer, Sub() viewer.Close())
+        WaitFor(Function() viewer.IsDisposed)
     End Sub
 
     <Fact>
@@ -72,6 +73,10 @@ Public Class SavingTests
             Assert.Equal(0L, CallForm(main, "KontrolaMDBExecute", conn, "SELECT TOP 1 Note FROM Hits"))
             Assert.Equal(-2147217865L, CallForm(main, "KontrolaMDBExecute", conn, "SELECT TOP 1 ID FROM NoSuchTable"))
             conn.Close()
+            ' A database that cannot be made (a folder has its name) is an error for the caller.
+            Dim folder = Path.Combine(App.Folder, "folder.mdb")
+            Directory.CreateDirectory(folder)
+            Assert.ThrowsAny(Of Exception)(Sub() CallForm(main, "CreateMDBFile", folder, "", "", ""))
         Finally
             App.Stop(main)
         End Try
@@ -103,10 +108,15 @@ Public Class SavingTests
     Sub AtStartTheQueuedHitsAreSavedToATextFileThatTheViewerShowsAndDeletesARoundFrom()
         Dim txt = Path.Combine(App.Folder, "txt", "hits.txt")
         If Directory.Exists(Path.GetDirectoryName(txt)) Then Directory.Delete(Path.GetDirectoryName(txt), True)
+        Dim mdb = Path.Combine(App.Folder, "txt.mdb")
+        File.Delete(mdb)
         Dim dev As Process = Nothing
-        Dim main = StartWithTarget(dev, "Mode=1", "AktivacePrvnimZasahem=1", "ZeptatNaUlozeni=1")
+        Dim main = StartWithTarget(dev, "Mode=1", "AktivacePrvnimZasahem=1", "ZeptatNaUlozeni=1", "MdbFile=" & mdb)
         Try
             ShootTwoRounds(main)
+            ' Saving to the MDB switched on meanwhile (as Options does); the text file chosen at
+            ' START is then the only one written.
+            main.UkladatMDBData = 1
             ' START asks whether to save the previous hits (Yes), then where; the folder is made.
             main.BeginInvoke(New MethodInvoker(AddressOf main.MenuActionStart.PerformClick))
             Dim dlg = App.Dialog(Of DlgSaveHits)()
@@ -127,9 +137,33 @@ Public Class SavingTests
         main = App.Start("UkladatTXTData=1", "TXTFile=" & txt)
         Try
             ViewAndDeleteSecondRound(main)
+            ' A file that is no picture, chosen as the target's picture, is refused; the old stays.
+            main.BeginInvoke(New MethodInvoker(AddressOf main.MenuViewer.PerformClick))
+            Dim viewer = App.Dialog(Of DlgViewer)()
+            Dim picture = OnForm(viewer, Function() viewer.pbTarget.Image)
+            Dim answered = App.Shown.Count
+            ' The dialog opens in the database's folder; Mono's dialog hangs when it is closed
+            ' while it makes the thumbnail of a picture there, so the folder is left without one.
+            File.Delete(Path.Combine(App.Folder, "txt", "treninkovy.png"))
+            viewer.BeginInvoke(New MethodInvoker(AddressOf viewer.MenuViewerChanegImg.PerformClick))
+            Dim chooser = CType(GetType(CommonDialog).GetField("form", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(viewer.OpenFileDialog), Form)
+            WaitFor(Function() chooser.Visible)
+            Dim field = Function(name As String) GetType(FileDialog).GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(viewer.OpenFileDialog)
+            OnForm(chooser, Sub()
+                                CType(field("fileNameComboBox"), ComboBox).Text = Path.Combine(App.Folder, "lang.txt")
+                                CType(field("openSaveButton"), Button).PerformClick()
+                            End Sub)
+            WaitFor(Function()
+                        App.CloseDialogs()
+                        Return App.Shown.Count > answered AndAlso OnForm(viewer, Function() viewer.Enabled)
+                    End Function)
+            Assert.Same(picture, OnForm(viewer, Function() viewer.pbTarget.Image))
+            Assert.Equal(400, picture.Width)
+            OnForm(viewer, Sub() viewer.Close())
         Finally
             App.Stop(main)
         End Try
+        Assert.False(File.Exists(mdb))
         Assert.Equal(3, File.ReadAllLines(txt).Length)
         Assert.Contains("1" & vbTab & "treninkovy.png" & vbTab, File.ReadAllText(Path.Combine(App.Folder, "txt", "hits_TargetConf.txt")))
     End Sub

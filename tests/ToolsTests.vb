@@ -66,9 +66,27 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Sub TimeSynchronisationWithoutAServerFailsAndLeavesTheClock()
+    Sub TimeSynchronisationWithoutAServerOrWithAnotherReplyFailsAndTheServerOutlivesAClientGoneEarly()
+        ' A server of the test's own that answers each client in another layout (the program's
+        ' synchronisation thread may be a client too).
+        Dim other As New TcpListener(IPAddress.Loopback, 0)
+        other.Start()
+        Dim answer As AsyncCallback = Nothing
+        answer = Sub(r)
+                     Try
+                         Using c = other.EndAcceptTcpClient(r)
+                             c.GetStream().Write({65, 66, 67}, 0, 3)
+                         End Using
+                         other.BeginAcceptTcpClient(answer, Nothing)
+                     Catch ex As Exception
+                         ' Stopped.
+                     End Try
+                 End Sub
+        other.BeginAcceptTcpClient(answer, Nothing)
         Dim main = App.Start("TimeServer=2", "IPTimeServer=127.0.0.1", "PortTimeClient=9")
         Try
+            Assert.Equal(0, App.CallForm(main, "SynchronizujCas"))
+            main.PortTimeClient = CType(other.LocalEndpoint, IPEndPoint).Port
             Assert.Equal(0, App.CallForm(main, "SynchronizujCas"))
             Dim port = App.FreePort()
             Daytime.StartTimeServer(port)
@@ -78,8 +96,20 @@ Public Class ToolsTests
                         Return served > Date.MinValue
                     End Function)
             Assert.InRange(served, Date.UtcNow.AddMinutes(-1), Date.UtcNow.AddMinutes(1))
+            ' Clients that reset their connection at once; the next client is still served.
+            For i = 1 To 200
+                Dim gone As New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+                gone.LingerState = New LingerOption(True, 0)
+                gone.Connect(IPAddress.Loopback, port)
+                gone.Close()
+            Next
+            Using c As New TcpClient("127.0.0.1", port)
+                c.ReceiveTimeout = 5000
+                Assert.Contains("UTC(NIST)", New StreamReader(c.GetStream()).ReadToEnd())
+            End Using
         Finally
             Daytime.EndTimeServer()
+            other.Stop()
             App.Stop(main)
         End Try
     End Sub
