@@ -458,11 +458,11 @@ Public Class DlgViewer
             ' The extension is compared in lower case, so .Mdb is an MDB file too. Any other
             ' extension returns the function's default of 0, and callers then build no SQL.
             sPripona = Path.GetExtension(SAVE_DB_FILE).ToLower()
-            If sPripona = ".mdb" Or sPripona = ".MDB" Then
+            If sPripona = ".mdb" Then
                 JeMDB_TXT = 1
                 Exit Function
             End If
-            If sPripona = ".txt" Or sPripona = ".TXT" Then
+            If sPripona = ".txt" Then
                 JeMDB_TXT = 2
                 Exit Function
             End If
@@ -1735,7 +1735,7 @@ dalsikolo:
 
         VolbaDB = System.IO.Path.GetExtension(SAVE_DB_FILE).ToLower()
         ' A file with any other extension opens no dialog.
-        If VolbaDB = ".mdb" Or VolbaDB = ".MDB" Then
+        If VolbaDB = ".mdb" Then
             DB_MDB = New DlgMDB
             DB_MDB.ViewerForm = Me
             JmenoDB = DB_MDB.ShowDialog(Me)
@@ -1755,7 +1755,7 @@ dalsikolo:
             DB_MDB.Dispose()
         End If
         'pokud pracuji s txt 
-        If VolbaDB = ".txt" Or VolbaDB = ".TXT" Then
+        If VolbaDB = ".txt" Then
             DB_TXT = New DlgTXT
             DB_TXT.ViewerForm = Me
             JmenoDB = DB_TXT.ShowDialog(Me)

@@ -1,6 +1,6 @@
 /* Stand-in for the target driver (Aptarget.dll), built as libaptarget.so and mapped in by the
- * dllmap of ATarget.exe.config under Mono. It talks to the
- * device in text lines over a serial tty or TCP: "?" asks for the address, the device answers
+ * dllmap of ATarget.exe.config under Mono. It talks to the device in text lines over a serial tty
+ * or TCP: "?" asks for the address, the device answers
  * "A <address>" and reports each shot as "S <x> <y> <gun> <hit> [<address of the sending target>]". */
 #include <arpa/inet.h>
 #include <errno.h>
