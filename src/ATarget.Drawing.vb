@@ -513,7 +513,7 @@ Partial Public Class ATarget
     Private Sub VolbyToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuOptions.Click
         ' LANG_ID is captured before the dialog so that a language change can be detected and the
         ' strings reloaded.
-        Dim AA As Integer = LANG_ID
+        Dim PuvodniJazyk As Integer = LANG_ID
         Dim di As New DlgVolby
         Dim ret As DialogResult
 
@@ -521,7 +521,7 @@ Partial Public Class ATarget
         ret = di.ShowDialog(Me)
         If ret = DialogResult.OK Then
 
-            If AA <> LANG_ID Then
+            If PuvodniJazyk <> LANG_ID Then
                 LNG.LoadResStrings(Me, LANG_ID)
                 LoadMenuResString()
             End If
@@ -546,7 +546,7 @@ Partial Public Class ATarget
                 End If
             End If
             ' The captions follow the columns just added or removed.
-            If AA <> LANG_ID Then LoadTabResString()
+            If PuvodniJazyk <> LANG_ID Then LoadTabResString()
 
             ' The worker threads are stopped before the connection is closed, then the target
             ' search starts again on the chosen transport.

@@ -195,11 +195,11 @@ Partial Public Class ATarget
     End Sub
 
     Private Function NactiTerc(ByVal tercfilename As String) As Boolean
-        Dim RoundZpravy As String
+        Dim zprava As String
         'Nactu konfiguracni soubor terce
         If tercfilename.Length <= 0 Then
-            RoundZpravy = "Není zadán konfigurační soubor!"
-            MessageBox.Show(RoundZpravy, LNG.LoadString("ATarget", "ATarget", LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            zprava = "Není zadán konfigurační soubor!"
+            MessageBox.Show(zprava, LNG.LoadString("ATarget", "ATarget", LANG_ID), MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return False
         End If
 
@@ -314,7 +314,7 @@ Partial Public Class ATarget
             Me.tsLabel.Text = LNG.LoadString("strHotovo", "Hotovo", LANG_ID)
         End If
 
-        Dim alREADY_SET_CLOCK As Boolean = False
+        Dim uzNastaveno As Boolean = False
         Dim s As Long
         Dim proDanyCas As Long
         ' TimeSynchEvery is in minutes; the period is kept in seconds.
@@ -330,8 +330,8 @@ Partial Public Class ATarget
             ' The loop polls every 10 ms, so s stays 0 for many passes. The flag lets only the
             ' first of them synchronise, and it is cleared once s moves on so the next period
             ' fires again.
-            If s = 0 And Not alREADY_SET_CLOCK Then
-                alREADY_SET_CLOCK = True
+            If s = 0 And Not uzNastaveno Then
+                uzNastaveno = True
                 If IPTimeServer.Length > 0 Then
                     si = SynchronizujCas()
                     If si = 0 Then
@@ -341,7 +341,7 @@ Partial Public Class ATarget
                     End If
                 End If
             ElseIf s <> 0 Then
-                alREADY_SET_CLOCK = False
+                uzNastaveno = False
             End If
             Thread.Sleep(10)
         Loop
@@ -598,7 +598,7 @@ Partial Public Class ATarget
     Private Function NajdiTerc()
         Dim StrDotaz() As Char
         Dim baudrate As Integer
-        Dim joderror As Integer
+        Dim otevreno As Integer
 
         Try
             Dim rc As Boolean
@@ -626,8 +626,8 @@ Partial Public Class ATarget
                 WriteLog(Me.DIAG, "CloseConnection1")
                 CloseConnection()
                 WriteLog(Me.DIAG, "OpenConnection " + COMPorts(i))
-                joderror = OpenConnection(StrDotaz, baudrate, XYSize)
-                If (joderror = 1) Then
+                otevreno = OpenConnection(StrDotaz, baudrate, XYSize)
+                If (otevreno = 1) Then
                     WriteLog(Me.DIAG, "OpenConnection=1")
                     VYSLAT = True
                     Dim TextZkousimPortDelegate As New TextZkousimPortCallback(AddressOf TextZkousimPort)
@@ -653,7 +653,7 @@ Partial Public Class ATarget
     Private Function NajdiIPTerc()
         Dim StrDotaz() As Char
         Dim i1 As Integer
-        Dim joderror As Integer
+        Dim otevreno As Integer
 
         Try
 
@@ -665,8 +665,8 @@ Partial Public Class ATarget
                 StrDotaz(StrDotaz.Length - 1) = Chr(0)
 
                 CloseIPConnection()
-                joderror = OpenIPConnection(StrDotaz, IPPort, XYSize)
-                If (joderror = 1) Then
+                otevreno = OpenIPConnection(StrDotaz, IPPort, XYSize)
+                If (otevreno = 1) Then
                     Dim TextZkousimPortDelegate As New TextZkousimPortCallback(AddressOf TextZkousimPort)
                     Invoke(TextZkousimPortDelegate, LNG.LoadString("TryingIPAddress", "Probíhá hledání terče na adrese:", LANG_ID) + " " + IPAdress(i1), False, False, My.Resources.magnify)
                     Return 1

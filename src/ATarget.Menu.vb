@@ -275,7 +275,7 @@ Partial Public Class ATarget
         Dim iCnt10000 As Integer
         Dim il10000 As Long
         Dim tStartCas As DateTime
-        Dim zAdresaRoute As PrebliknoutLedkyCallback
+        Dim zPreblikni As PrebliknoutLedkyCallback
         Dim lCasSec As Long
         Dim scCas As SetTextObjCallback
         Dim cCurCas As Long
@@ -303,7 +303,7 @@ Partial Public Class ATarget
         iAdd5000 = 0
         iCnt5000 = 0
         scCas = AddressOf SetTextObj
-        zAdresaRoute = AddressOf PrebliknoutLedky
+        zPreblikni = AddressOf PrebliknoutLedky
         Dim zKonec As New BlikejKonecLedkyCallback(AddressOf BlikejKonecLedky)
         lStartCas = Now.Ticks
         Do While bRun
@@ -338,7 +338,7 @@ Partial Public Class ATarget
                 iCnt5000 = iCnt5000 + 1
                 iCnt10000 = iCnt10000 + 1
                 Try
-                    Me.Invoke(zAdresaRoute, New Object() {250, NEZASAH_BLIK_LED})
+                    Me.Invoke(zPreblikni, New Object() {250, NEZASAH_BLIK_LED})
                 Catch ex
                 End Try
             End If
@@ -351,7 +351,7 @@ Partial Public Class ATarget
                 iAdd5000 = iAdd5000 + 1
                 iAdd10000 = iAdd10000 + 1
                 Try
-                    Me.Invoke(zAdresaRoute, New Object() {500, NEZASAH_BLIK_LED})
+                    Me.Invoke(zPreblikni, New Object() {500, NEZASAH_BLIK_LED})
                 Catch ex
                 End Try
             End If
@@ -546,7 +546,7 @@ Partial Public Class ATarget
     End Sub
 
     Public Sub CreateMDBFile(ByVal mdbfile As String, ByVal mdwfile As String, ByVal user As String, ByVal pass As String)
-        Dim cbIns As New ADOX.Catalog()
+        Dim katalog As New ADOX.Catalog()
         Dim strCreateConnect As String
         Dim cCurs As Cursor
         Dim sgSetCurs As SetCursorCallback
@@ -573,9 +573,9 @@ Partial Public Class ATarget
             ' Catalog.Create runs only for a missing file. An existing file keeps its tables and
             ' only gets the missing tables and columns added below.
             If Not File.Exists(mdbfile) Then
-                cbIns.Create(strCreateConnect)
-                cbIns.ActiveConnection.Close()
-                cbIns = Nothing
+                katalog.Create(strCreateConnect)
+                katalog.ActiveConnection.Close()
+                katalog = Nothing
             End If
 
             myCN = New System.Data.OleDb.OleDbConnection(strCreateConnect)

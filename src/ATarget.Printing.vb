@@ -73,8 +73,8 @@ Partial Public Class ATarget
             Dim sPath As String = Path.GetDirectoryName(savefile)
             If Not Directory.Exists(sPath) Then
                 Dim s As String = String.Format(LNG.LoadString("DirNotExist", "Složka '{0}' neexistuje. Chcete ji vytvořit?", LANG_ID), sPath)
-                Dim part As DialogResult = MessageBox.Show(s, LNG.LoadString("ATarget", "ATarget", LANG_ID), MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                If (part = DialogResult.No) Then Return False
+                Dim odpoved As DialogResult = MessageBox.Show(s, LNG.LoadString("ATarget", "ATarget", LANG_ID), MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+                If (odpoved = DialogResult.No) Then Return False
 
                 Dim di As DirectoryInfo = Directory.CreateDirectory(sPath)
             End If

@@ -14,7 +14,7 @@ Partial Public Class ATarget
         ' -1 means no query is pending. Coordinates are read only after VYSLAT has started the
         ' timer.
         Dim startOK As Long = -1
-        Dim ok, gun, hit, terc, x, y, zasah As Integer
+        Dim ok, gun, adresa, prislo, x, y, zasah As Integer
         Dim formOK As TextZkousimPortCallback
         Dim formData As TextZkousimPortCallback
 
@@ -29,8 +29,8 @@ Partial Public Class ATarget
             End If
 
             If (startOK > -1) Then
-                ok = PrislySouradnice(terc, x, y, gun, hit, zasah, 0)
-                ok = KontrolaAdresyTerce(hit)
+                ok = PrislySouradnice(prislo, x, y, gun, adresa, zasah, 0)
+                ok = KontrolaAdresyTerce(adresa)
                 If (ok = 0) Then
                     ' With NehledatTerce = 1 any target address is accepted.
                     If (NehledatTerce = 1) Then
@@ -42,17 +42,17 @@ Partial Public Class ATarget
                     formData = New TextZkousimPortCallback(AddressOf TextZkousimPort)
                     ' Invoke runs on the UI thread, which owns the dialog controls, and blocks
                     ' until it finishes.
-                    Me.Invoke(formData, New Object() {LNG.LoadString("ErrorNum", "Chyba č.: ", LANG_ID) + hit.ToString + vbCrLf + vbCrLf + LNG.LoadString("ContactRentevan", "Pro bližší informace kontaktujte firmu RENTEVAN.", LANG_ID), False, True, My.Resources.Annotate_Error})
+                    Me.Invoke(formData, New Object() {LNG.LoadString("ErrorNum", "Chyba č.: ", LANG_ID) + adresa.ToString + vbCrLf + vbCrLf + LNG.LoadString("ContactRentevan", "Pro bližší informace kontaktujte firmu RENTEVAN.", LANG_ID), False, True, My.Resources.Annotate_Error})
                     UKONCIT_VLAKNO_TIMER_PORT = True
                 End If
 
-                If (ok = 1 And terc = 1 And hit > -1) Then
+                If (ok = 1 And prislo = 1 And adresa > -1) Then
                     WriteLog(DIAG, "Terc nalezen")
 
                     ' The COM port is stored only once a target has answered, so the ini keeps the
                     ' last working port.
                     WriteToIni("CommPort", COMPorts(IndexCOMPort))
-                    AdresaTerce = hit
+                    AdresaTerce = adresa
                     If (UkladatMDBData = 1) Then
                         PrihlasitTerc(AdresaTerce, SHOOT_PLACE)
                     End If
@@ -119,8 +119,8 @@ Partial Public Class ATarget
         ' The 50 s timeout counts from thread start even before a connection exists, so a link
         ' that never connects also moves on to the next IP.
         Dim startOK As Long = Now.Ticks
-        Dim ok, gun, hit, terc, x, y, zasah As Integer
-        Dim formOK, formData, formFind As TextZkousimPortCallback
+        Dim ok, gun, adresa, prislo, x, y, zasah As Integer
+        Dim formOK, formData As TextZkousimPortCallback
 
         UKONCIT_VLAKNO_TIMER_IP = False
         THREAD_TIMER_IP_UKONCEN = False
@@ -165,10 +165,10 @@ Partial Public Class ATarget
             End If
 
             If (startOK > -1 And VYSLAT = True) Then
-                ok = PrislySouradnice(terc, x, y, gun, hit, zasah, 0)
-                WriteLog(DIAG, "ret=" + ok.ToString + " ok=" + terc.ToString + " x=" + x.ToString + " y=" + y.ToString + " gun=" + gun.ToString + " target=" + hit.ToString + " hit=" + zasah.ToString)
+                ok = PrislySouradnice(prislo, x, y, gun, adresa, zasah, 0)
+                WriteLog(DIAG, "ret=" + ok.ToString + " ok=" + prislo.ToString + " x=" + x.ToString + " y=" + y.ToString + " gun=" + gun.ToString + " target=" + adresa.ToString + " hit=" + zasah.ToString)
 
-                ok = KontrolaAdresyTerce(hit)
+                ok = KontrolaAdresyTerce(adresa)
                 If (ok = 0) Then
                     If (NehledatTerce = 1) Then
                         ok = 1
@@ -176,19 +176,19 @@ Partial Public Class ATarget
                 End If
 
                 If (ok = 0) Then
-                    WriteLog(DIAG, "Terc neprosel kontrolou " + hit.ToString)
+                    WriteLog(DIAG, "Terc neprosel kontrolou " + adresa.ToString)
                     FlushLog(DIAG, "atarget")
 
                     formData = New TextZkousimPortCallback(AddressOf TextZkousimPort)
-                    Me.Invoke(formData, New Object() {LNG.LoadString("ErrorNum", "Chyba č.: ", LANG_ID) + hit.ToString + vbCrLf + vbCrLf + LNG.LoadString("ContactRentevan", "Pro bližší informace kontaktujte firmu RENTEVAN.", LANG_ID), False, True, My.Resources.Annotate_Error})
+                    Me.Invoke(formData, New Object() {LNG.LoadString("ErrorNum", "Chyba č.: ", LANG_ID) + adresa.ToString + vbCrLf + vbCrLf + LNG.LoadString("ContactRentevan", "Pro bližší informace kontaktujte firmu RENTEVAN.", LANG_ID), False, True, My.Resources.Annotate_Error})
                     UKONCIT_VLAKNO_TIMER_IP = True
                 End If
 
-                If (ok = 1 And terc = 1 And hit > -1) Then
+                If (ok = 1 And prislo = 1 And adresa > -1) Then
                     WriteLog(DIAG, "Nasel terc")
                     FlushLog(DIAG, "atarget")
 
-                    AdresaTerce = hit
+                    AdresaTerce = adresa
                     If (UkladatMDBData = 1) Then
                         PrihlasitTerc(AdresaTerce, SHOOT_PLACE)
                     End If
@@ -595,9 +595,9 @@ Partial Public Class ATarget
 
 #Region " Zpracovani souradnic v samostatnem vlaknu "
     Private Sub thTimerSour()
-        Dim GUN, x, y, hit, target As Integer
-        Dim ok, terc, timeout As Integer
-        Dim formOK, formData As PridejZasahCallback
+        Dim GUN, x, y, adresa, zasah As Integer
+        Dim ok, prislo, timeout As Integer
+        Dim formData As PridejZasahCallback
 
         UKONCIT_VLAKNO_TIMER_SOUR = False
         THREAD_TIMER_SOUR_UKONCEN = False
@@ -610,7 +610,7 @@ Partial Public Class ATarget
                 For timeout = 0 To 512 - 1
                     ' Up to 512 readings are taken per pass, so a queued burst is drained before
                     ' sleeping. The loop index is passed as the timeout argument.
-                    ok = PrislySouradnice(terc, x, y, GUN, hit, target, timeout)
+                    ok = PrislySouradnice(prislo, x, y, GUN, adresa, zasah, timeout)
 
                     '------------------------------
                     If ((x >= 255 Or y >= 255) And XYSize = 1) Then
@@ -626,7 +626,7 @@ Partial Public Class ATarget
                     End If
                     '------------------------------
 
-                    ok = KontrolaAdresyTerce(hit)
+                    ok = KontrolaAdresyTerce(adresa)
                     If (ok = 0) Then
                         If (NehledatTerce = 1) Then
                             ok = 1
@@ -636,10 +636,10 @@ Partial Public Class ATarget
                     If (ok = 0) Then
                         ' MsgBox blocks this thread until it is closed, so no coordinates are
                         ' processed meanwhile. Since ok stays 0, the loop then exits.
-                        MsgBox(LNG.LoadString("ErrorNum", "Chyba č.: ", LANG_ID) + hit.ToString + vbCrLf + vbCrLf + LNG.LoadString("ContactRentevan", "Pro bližší informace kontaktujte firmu RENTEVAN.", LANG_ID), MsgBoxStyle.Critical, LNG.LoadString("ATarget", "ATarget", LANG_ID))
+                        MsgBox(LNG.LoadString("ErrorNum", "Chyba č.: ", LANG_ID) + adresa.ToString + vbCrLf + vbCrLf + LNG.LoadString("ContactRentevan", "Pro bližší informace kontaktujte firmu RENTEVAN.", LANG_ID), MsgBoxStyle.Critical, LNG.LoadString("ATarget", "ATarget", LANG_ID))
                     End If
 
-                    If (ok = 1 And terc = 1 And GUN <> -1) Then
+                    If (ok = 1 And prislo = 1 And GUN <> -1) Then
                         If (XYSize = 2) Then
                             ' In 2-byte mode only the low 11 bits hold the coordinate (0 to 2047).
                             ' Example: &H0A05 (2565) becomes &H205 (517).
@@ -650,7 +650,7 @@ Partial Public Class ATarget
                         If (KALIBRACE = False) Then
                             WriteLog(DIAG, "Prisly souradnice")
                             formData = New PridejZasahCallback(AddressOf PridejZasah)
-                            Me.Invoke(formData, New Object() {x, y, GUN, target})
+                            Me.Invoke(formData, New Object() {x, y, GUN, zasah})
                         Else
                             ' In calibration mode the hit becomes the new target centre and is
                             ' written to the ini, then it is still passed to PridejZasah.
@@ -659,10 +659,10 @@ Partial Public Class ATarget
                             WriteToIni("StredTerceX", STRED_TERC_X.ToString)
                             WriteToIni("StredTerceY", STRED_TERC_Y.ToString)
                             formData = New PridejZasahCallback(AddressOf PridejZasah)
-                            Me.Invoke(formData, New Object() {x, y, GUN, target})
+                            Me.Invoke(formData, New Object() {x, y, GUN, zasah})
                         End If
                     Else
-                        ' The first reading that is not a valid hit (ok not 1, terc not 1 or GUN =
+                        ' The first reading that is not a valid hit (ok not 1, prislo not 1 or GUN =
                         ' -1) ends this pass.
                         Exit For
                     End If

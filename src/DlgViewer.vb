@@ -1325,7 +1325,7 @@ dalsikolo:
 
     Private Sub NactiTercZDB()
         Dim dataset_sql As DataTable ' tabulka pro načtení dat
-        Dim TabOment_Zaznam1 As DataRow ' načtený záznam nastavení terče
+        Dim ZaznamNastaveni As DataRow ' načtený záznam nastavení terče
         Dim adp As OleDbDataAdapter ' model plnění tabulky
         Dim SQLVyraz As String ' pomocný sql string
         Dim ImageStream As Stream ' obrázek uložený v databázi
@@ -1366,7 +1366,7 @@ dalsikolo:
 
 
             If dataset_sql.Rows.Count > 0 Then
-                TabOment_Zaznam1 = dataset_sql.Rows(0)
+                ZaznamNastaveni = dataset_sql.Rows(0)
                 ' The picture of the database shown before is released.
                 If Not IsNothing(pbTarget.Image) Then
                     pbTarget.Image.Dispose()
@@ -1377,7 +1377,7 @@ dalsikolo:
                     ' In an Access database the picture is stored as bytes. Image.FromStream needs
                     ' its stream to stay open for the life of the image, so the MemoryStream is
                     ' not closed here.
-                    curimage = CType(TabOment_Zaznam1("TImage"), Byte())
+                    curimage = CType(ZaznamNastaveni("TImage"), Byte())
                     ImageStream = New MemoryStream(curimage)
                     pbTarget.Image = Image.FromStream(ImageStream)
                 End If
@@ -1387,7 +1387,7 @@ dalsikolo:
                         ' In a text database TImage holds a file name relative to the database
                         ' folder. A failed image load shows a message, and the remaining settings
                         ' are still read.
-                        pbTarget.Image = Image.FromFile((Path.GetDirectoryName(SAVE_DB_FILE) & "\" & TabOment_Zaznam1("TImage")).Replace("\"c, Path.DirectorySeparatorChar))
+                        pbTarget.Image = Image.FromFile((Path.GetDirectoryName(SAVE_DB_FILE) & "\" & ZaznamNastaveni("TImage")).Replace("\"c, Path.DirectorySeparatorChar))
                     Catch ex As Exception
                         MsgBox("Error in configuration: " & ex.Message.ToString, MsgBoxStyle.Critical, "ATarget ERROR!")
                     End Try
@@ -1397,13 +1397,13 @@ dalsikolo:
                 ' and the fields after it keep their previous values. When the table has no row,
                 ' the values from the previous database or the defaults from DlgViewer_Load
                 ' remain.
-                ROZMER_TERCE = TabOment_Zaznam1("TSize")
-                MAX_ROZMER_TERCE = TabOment_Zaznam1("MaxSize")
-                STRED_TERC_X = TabOment_Zaznam1("CenterX")
-                STRED_TERC_Y = TabOment_Zaznam1("CenterY")
-                Prehodit_Soradnice_Terce = TabOment_Zaznam1("CoordRotation")
-                Prumer_naboje = TabOment_Zaznam1("BulletCalibre")
-                PRESNOST = TabOment_Zaznam1("TargetPrecision")
+                ROZMER_TERCE = ZaznamNastaveni("TSize")
+                MAX_ROZMER_TERCE = ZaznamNastaveni("MaxSize")
+                STRED_TERC_X = ZaznamNastaveni("CenterX")
+                STRED_TERC_Y = ZaznamNastaveni("CenterY")
+                Prehodit_Soradnice_Terce = ZaznamNastaveni("CoordRotation")
+                Prumer_naboje = ZaznamNastaveni("BulletCalibre")
+                PRESNOST = ZaznamNastaveni("TargetPrecision")
             End If
         Catch ex As Exception
             MsgBox("Error in configuration: " & ex.Message.ToString, MsgBoxStyle.Critical, "ATarget ERROR!")
@@ -1731,15 +1731,15 @@ dalsikolo:
         Dim VolbaDB As String
         Dim DB_MDB As DlgMDB
         Dim DB_TXT As DlgTXT
-        Dim JmenoDB As DialogResult
+        Dim Vysledek As DialogResult
 
         VolbaDB = System.IO.Path.GetExtension(SAVE_DB_FILE).ToLower()
         ' A file with any other extension opens no dialog.
         If VolbaDB = ".mdb" Then
             DB_MDB = New DlgMDB
             DB_MDB.ViewerForm = Me
-            JmenoDB = DB_MDB.ShowDialog(Me)
-            If JmenoDB = Windows.Forms.DialogResult.OK Then
+            Vysledek = DB_MDB.ShowDialog(Me)
+            If Vysledek = Windows.Forms.DialogResult.OK Then
                 If SAVE_DB_FILE.Length > 0 Then
                     tvSeznam.Nodes.Clear()
                     OtevriDatabazi()
@@ -1758,8 +1758,8 @@ dalsikolo:
         If VolbaDB = ".txt" Then
             DB_TXT = New DlgTXT
             DB_TXT.ViewerForm = Me
-            JmenoDB = DB_TXT.ShowDialog(Me)
-            If JmenoDB = Windows.Forms.DialogResult.OK Then
+            Vysledek = DB_TXT.ShowDialog(Me)
+            If Vysledek = Windows.Forms.DialogResult.OK Then
                 If SAVE_DB_FILE.Length > 0 Then
                     tvSeznam.Nodes.Clear()
                     OtevriDatabazi()
@@ -1983,13 +1983,13 @@ dalsikolo:
         Dim DatumCasStart As DateTime
         Dim DatumCasEnd As DateTime
         Dim ShootPlace As Integer
-        Dim LineNum As Integer
+        Dim Kolo As Integer
         Dim type_db As Integer
         Dim Jmeno_Tabulky As String
         Dim tabarr() As String
-        Dim RoundStart As Integer
-        Dim RoundEnd As Integer
-        Dim zprava As String
+        Dim IdStart As Integer
+        Dim IdEnd As Integer
+        Dim SQLVyraz As String
 
         ' The depth of the selected node decides what is deleted. The menu item is enabled only
         ' while the tree has focus and contains nodes.
@@ -2002,7 +2002,7 @@ dalsikolo:
             Try
                 Me.Cursor = Cursors.WaitCursor
                 type_db = JeMDB_TXT()
-                zprava = ""
+                SQLVyraz = ""
                 If type_db = 1 Then
                     Select Case tabarr.Length
                         Case 1 'mazání jednoho dne
@@ -2031,16 +2031,13 @@ dalsikolo:
                                 DatumCasEnd = New DateTime(DatumCasStart.Year, DatumCasStart.Month, _
                                  DatumCasStart.Day, 23, 59, 59)
                                 ShootPlace = CType(tvSeznam.SelectedNode.Nodes(ll).Parent.Parent.Tag, Integer)
-                                LineNum = CType(tvSeznam.SelectedNode.Nodes(ll).Tag, Integer)
-                                RoundStart = CType(tvSeznam.SelectedNode.Nodes(ll).Parent.Tag, Integer)
-                                RoundEnd = -1
+                                Kolo = CType(tvSeznam.SelectedNode.Nodes(ll).Tag, Integer)
+                                IdStart = CType(tvSeznam.SelectedNode.Nodes(ll).Parent.Tag, Integer)
+                                IdEnd = -1
                                 If Not IsNothing(tvSeznam.SelectedNode.Nodes(ll).Parent.NextNode) Then
-                                    RoundEnd = CType(tvSeznam.SelectedNode.Nodes(ll).Parent.NextNode.Tag, Integer)
+                                    IdEnd = CType(tvSeznam.SelectedNode.Nodes(ll).Parent.NextNode.Tag, Integer)
                                 End If
-                                ' LineNum carries the round node's Tag, which is the round number.
-                                ' RoundStart and RoundEnd carry the session IDs, matching
-                                ' VymazatKolo's round, id1 and id2.
-                                VymazatKolo(DatumCasStart, DatumCasEnd, ShootPlace, LineNum, RoundStart, RoundEnd)
+                                VymazatKolo(DatumCasStart, DatumCasEnd, ShootPlace, Kolo, IdStart, IdEnd)
 
                             Next ll
 
@@ -2049,15 +2046,13 @@ dalsikolo:
                             DatumCasEnd = New DateTime(DatumCasStart.Year, DatumCasStart.Month, _
                              DatumCasStart.Day, 23, 59, 59)
                             ShootPlace = CType(tvSeznam.SelectedNode.Parent.Parent.Tag, Integer)
-                            LineNum = CType(tvSeznam.SelectedNode.Tag, Integer)
-                            RoundStart = CType(tvSeznam.SelectedNode.Parent.Tag, Integer)
-                            RoundEnd = -1
+                            Kolo = CType(tvSeznam.SelectedNode.Tag, Integer)
+                            IdStart = CType(tvSeznam.SelectedNode.Parent.Tag, Integer)
+                            IdEnd = -1
                             If Not IsNothing(tvSeznam.SelectedNode.Parent.NextNode) Then
-                                RoundEnd = CType(tvSeznam.SelectedNode.Parent.NextNode.Tag, Integer)
+                                IdEnd = CType(tvSeznam.SelectedNode.Parent.NextNode.Tag, Integer)
                             End If
-                            ' As in the loop above, LineNum is the round number and RoundStart and
-                            ' RoundEnd are the session's ID bounds.
-                            VymazatKolo(DatumCasStart, DatumCasEnd, ShootPlace, LineNum, RoundStart, RoundEnd)
+                            VymazatKolo(DatumCasStart, DatumCasEnd, ShootPlace, Kolo, IdStart, IdEnd)
 
                     End Select
                 End If
@@ -2066,12 +2061,12 @@ dalsikolo:
                     ' A text database deletes the selected round, within its day and session.
                     DatumCasStart = CType(tvSeznam.SelectedNode.Parent.Parent.Parent.Tag, DateTime)
                     DatumCasEnd = New DateTime(DatumCasStart.Year, DatumCasStart.Month, DatumCasStart.Day, 23, 59, 59)
-                    zprava = "DELETE FROM " & Jmeno_Tabulky & " WHERE ShootPlace=" & tvSeznam.SelectedNode.Parent.Parent.Tag & " AND Round=" & tvSeznam.SelectedNode.Tag.ToString & " AND ActTime>=" & _
+                    SQLVyraz = "DELETE FROM " & Jmeno_Tabulky & " WHERE ShootPlace=" & tvSeznam.SelectedNode.Parent.Parent.Tag & " AND Round=" & tvSeznam.SelectedNode.Tag.ToString & " AND ActTime>=" & _
                     DatumCasStart.ToString("#MM/dd/yyyy hh:mm:ss tt#", New CultureInfo("en-US")) & _
                     " AND ActTime<=" & DatumCasEnd.ToString("#MM/dd/yyyy hh:mm:ss tt#", New CultureInfo("en-US")) & _
                     " AND ID>=" & tvSeznam.SelectedNode.Parent.Tag & If(IsNothing(tvSeznam.SelectedNode.Parent.NextNode), "", " AND ID<" & tvSeznam.SelectedNode.Parent.NextNode.Tag)
                     Dim KONNECT As OleDbConnection = OpenMdbConnection()
-                    Dim cmd As New OleDbCommand(zprava, KONNECT)
+                    Dim cmd As New OleDbCommand(SQLVyraz, KONNECT)
                     cmd.ExecuteNonQuery()
                     CloseMdbConnection(KONNECT)
                 End If

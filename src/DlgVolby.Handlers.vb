@@ -542,19 +542,17 @@ Partial Public Class DlgVolby
 
     Private Sub Number_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtStredY.Validating, txtStredX.Validating, txtMaxRozmerTerce.Validating, txtHitIs.Validating
         Dim d As Double
-        Dim txtPrumNaboje As System.Windows.Forms.TextBox
-        ' This local txtPrumNaboje is the sender, one of the boxes listed in Handles. It
-        ' hides the form field of the same name.
-        txtPrumNaboje = sender
+        Dim txt As System.Windows.Forms.TextBox
+        txt = sender
         Try
-            ValidateNumber(txtPrumNaboje.Text, d)
+            ValidateNumber(txt.Text, d)
 
         Catch ex As Exception
             ' Cancelling keeps focus in the box until the number is valid. The text is selected
             ' for retyping.
             e.Cancel = True
-            txtPrumNaboje.Select(0, txtPrumNaboje.Text.Length)
-            ErrorProvider1.SetError(CType(txtPrumNaboje, Control), ex.Message)
+            txt.Select(0, txt.Text.Length)
+            ErrorProvider1.SetError(CType(txt, Control), ex.Message)
         End Try
     End Sub
 

@@ -105,16 +105,16 @@ Partial Public Class DlgVolby
         MainForm.WriteToIni("PrumStrely", CStr(MainForm.Prumer_naboje))
 
         ' This follows the same two-culture parse as the diameter, with a fallback of 7.3.
-        Dim ZasX As Double
+        Dim ZasahJe As Double
         If Double.TryParse(txtHitIs.Text, Globalization.NumberStyles.AllowDecimalPoint, _
-        New System.Globalization.CultureInfo("en-US"), ZasX) = True Then
-            If Not MainForm.HitIs = ZasX Then treba_prekreslit = True
-            MainForm.HitIs = ZasX
+        New System.Globalization.CultureInfo("en-US"), ZasahJe) = True Then
+            If Not MainForm.HitIs = ZasahJe Then treba_prekreslit = True
+            MainForm.HitIs = ZasahJe
         Else
             If Double.TryParse(txtHitIs.Text, Globalization.NumberStyles.AllowDecimalPoint, _
-            New System.Globalization.CultureInfo("cs-CZ"), ZasX) = True Then
-                If Not MainForm.HitIs = ZasX Then treba_prekreslit = True
-                MainForm.HitIs = ZasX
+            New System.Globalization.CultureInfo("cs-CZ"), ZasahJe) = True Then
+                If Not MainForm.HitIs = ZasahJe Then treba_prekreslit = True
+                MainForm.HitIs = ZasahJe
             Else
                 If Not MainForm.HitIs = 7.3 Then treba_prekreslit = True
                 MainForm.HitIs = 7.3
