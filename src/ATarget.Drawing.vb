@@ -506,7 +506,7 @@ Partial Public Class ATarget
         Dim retVal As New System.Text.StringBuilder(500)
         ' A missing key returns strDefValue. Values longer than the 500-character buffer come back
         ' truncated.
-        Dim AllLen As Integer = GetPrivateProfileString("Hlavni", strName, strDefValue, retVal, retVal.Capacity, AppPath & "\AiTarget.dll")
+        GetPrivateProfileString("Hlavni", strName, strDefValue, retVal, retVal.Capacity, AppPath & "\AiTarget.dll")
         Return (retVal.ToString)
     End Function
 
@@ -560,11 +560,6 @@ Partial Public Class ATarget
             End If
 
             strCommBit = ReadFromIni("CommBits", "57600")
-            Dim CommBits As Integer, ok As Boolean
-
-
-            ok = Integer.TryParse(strCommBit, CommBits)
-            If ok = False Then CommBits = 57600
 
             ' Cleared so that a target found on the previous connection is not taken as found on
             ' the new one.
@@ -579,9 +574,8 @@ Partial Public Class ATarget
                 lTimerIPThread.Start()
                 dlgFindTarget = New DlgFindTarget
                 dlgFindTarget.OK_Button.Enabled = False
-                ret = CType(NajdiIPTerc(), System.Windows.Forms.DialogResult)
-                ' None means there is no IP address to try, so the search dialog is not shown.
-                If ret = DialogResult.None Then
+                ' 0 means there is no IP address to try, so the search dialog is not shown.
+                If NajdiIPTerc() = 0 Then
                     MsgBox(LNG.LoadString("NoIP", "Není žádná IP adresa!", LANG_ID), MsgBoxStyle.Critical, LNG.LoadString("ATarget", "ATarget", LANG_ID))
                 Else
                     dlgFindTarget.ShowDialog()
@@ -601,9 +595,8 @@ Partial Public Class ATarget
                 dlgFindTarget = New DlgFindTarget
                 dlgFindTarget.OK_Button.Enabled = False
                 ChybaHledaniTerce = 0
-                ret = CType(NajdiTerc(), System.Windows.Forms.DialogResult)
-                ' None means there is no free port, so the search dialog is not shown.
-                If ret = DialogResult.None Then
+                ' 0 means there is no free port, so the search dialog is not shown.
+                If NajdiTerc() = 0 Then
                     MsgBox(LNG.LoadString("NoFreePort", "Není žádný volný port!", LANG_ID), MsgBoxStyle.Critical, LNG.LoadString("ATarget", "ATarget", LANG_ID))
 
                 Else

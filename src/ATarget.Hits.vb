@@ -340,12 +340,12 @@ Partial Public Class ATarget
                 iccCell = New TextAndImageCell()
                 iccCell.Image = Me.LedGreen.Image
                 iccCell.Value = Me.LNG.LoadString("txtHit", "Zásah", Me.LANG_ID)
-                tr_row.Cells.Add(CType(iccCell, DataGridViewCell))
+                tr_row.Cells.Add(iccCell)
             Else
                 iccCell = New TextAndImageCell()
                 iccCell.Image = Me.LedRed.Image
                 iccCell.Value = Me.LNG.LoadString("txtNoHit", "Nezásah", Me.LANG_ID)
-                tr_row.Cells.Add(CType(iccCell, DataGridViewCell))
+                tr_row.Cells.Add(iccCell)
             End If
 
             item = New DataGridViewTextBoxCell()
@@ -440,9 +440,6 @@ Partial Public Class ATarget
         ZASAHYDB(db_row_num) = New S_ZasahDB
         ZASAHYDB(db_row_num).shooting = "0"
         ZASAHYDB(db_row_num).points = "null"
-
-        Dim casZasahu As Integer
-        casZasahu = CInt((Now.Ticks - (StartCas.Ticks)) / 100000)
 
         If CAS = 0 Then
             ZASAHYDB(db_row_num).hittime = (CAS1 * 100).ToString

@@ -244,9 +244,7 @@ Partial Public Class ATarget
     ''' </summary>
     Private Sub WriteLog(ByVal diagnostika As Integer, ByVal t1 As String)
         Try
-            Dim p() As Char
-            p = t1.ToArray
-            WriteLogBuff(diagnostika, p)
+            WriteLogBuff(diagnostika, t1.ToArray)
         Catch ex As Exception
             MsgBox("Error in WriteLog: " & ex.Message.ToString(), MsgBoxStyle.Critical, "ATarget ERROR!")
         End Try
@@ -442,7 +440,7 @@ Partial Public Class ATarget
             If IsNumeric(val) Then
                 hi = CInt(val)
             Else
-                hi = CInt(100)
+                hi = 100
             End If
 
             TabZasahy.Columns(j).Width = hi
@@ -605,7 +603,7 @@ Partial Public Class ATarget
             rc = Integer.TryParse(strCommBit, baudrate)
             If Not rc Then
                 ' A baud rate that is missing or not an integer falls back to 57600.
-                baudrate = CInt(57600)
+                baudrate = 57600
             End If
 
             If IsNothing(COMPorts) Then

@@ -711,13 +711,12 @@ Partial Public Class ATarget
 
         Try
             Dim cmdOleDB As OleDbCommand
-            Dim num As Integer
 
             cmdOleDB = New OleDbCommand(sql, myConn)
             ' This is also used for SELECT probes, where only whether it throws matters and any
             ' rows are discarded. It returns 0 on success or the OleDbException's ErrorCode; other
             ' exceptions reach the caller.
-            num = cmdOleDB.ExecuteNonQuery()
+            cmdOleDB.ExecuteNonQuery()
             cmdOleDB = Nothing
 
             Return 0

@@ -281,8 +281,7 @@ Partial Public Class ATarget
             path = IO.Path.GetDirectoryName(path)
             ' PathRelativePathTo needs a buffer of at least MAX_PATH characters.
             Dim dest As New StringBuilder(260) ' MAX_PATH
-            Dim attr As Int32 = 16 ' FILE_ATTRIBUTE_DIRECTORY
-            Dim retVal As Boolean = PathRelativePathTo(dest, path, attr, cesta, attr)
+            Dim retVal As Boolean = PathRelativePathTo(dest, path, FILE_ATTRIBUTE_DIRECTORY, cesta, FILE_ATTRIBUTE_DIRECTORY)
             ' Where no relative path exists, e.g. on another drive, the full path is kept.
             PrintTemplate = If(retVal, dest.ToString, cesta)
             WriteToIni("PrintTemplate", PrintTemplate)

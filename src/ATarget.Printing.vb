@@ -76,7 +76,7 @@ Partial Public Class ATarget
                 Dim odpoved As DialogResult = MessageBox.Show(s, LNG.LoadString("ATarget", "ATarget", LANG_ID), MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                 If (odpoved = DialogResult.No) Then Return False
 
-                Dim di As DirectoryInfo = Directory.CreateDirectory(sPath)
+                Directory.CreateDirectory(sPath)
             End If
 
             Dim ext As String = Path.GetExtension(savefile)

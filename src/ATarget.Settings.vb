@@ -69,7 +69,6 @@ Partial Public Class ATarget
     Private Sub PrectiNastaveniZRegistru()
         'precte nastaveni a nastavi vzhled okna a menu
         Dim t_temp As String
-        Dim bTemp As Boolean
         Dim tempStrDecode As Coding64
         Dim dbl As Double
         Dim sb As StringBuilder
@@ -240,10 +239,10 @@ Partial Public Class ATarget
             ' tried first, then cs-CZ, so "4.5" and "4,5" both give 4.5. A value like "-1" fails
             ' both and falls back to 4.5.
             If Double.TryParse(t_temp, System.Globalization.NumberStyles.AllowDecimalPoint, New System.Globalization.CultureInfo("en-US"), dbl) Then
-                Prumer_naboje = CDbl(dbl)
+                Prumer_naboje = dbl
             Else
                 If Double.TryParse(t_temp, System.Globalization.NumberStyles.AllowDecimalPoint, New System.Globalization.CultureInfo("cs-CZ"), dbl) Then
-                    Prumer_naboje = CDbl(dbl)
+                    Prumer_naboje = dbl
                 Else
                     Prumer_naboje = 4.5
                 End If
@@ -251,10 +250,10 @@ Partial Public Class ATarget
 
             t_temp = ReadFromIni("ZasahJe", "7.3")
             If Double.TryParse(t_temp, System.Globalization.NumberStyles.AllowDecimalPoint, New System.Globalization.CultureInfo("en-US"), dbl) Then
-                HitIs = CDbl(dbl)
+                HitIs = dbl
             Else
                 If Double.TryParse(t_temp, System.Globalization.NumberStyles.AllowDecimalPoint, New System.Globalization.CultureInfo("cs-CZ"), dbl) Then
-                    HitIs = CDbl(dbl)
+                    HitIs = dbl
                 Else
                     HitIs = 7.3
                 End If
@@ -417,7 +416,7 @@ Partial Public Class ATarget
             sb = New StringBuilder(260)
             ' Relating the executable folder to itself gives a relative path, which becomes the
             ' default for the folders and data files below. The return value is not used.
-            bTemp = CBool(PathRelativePathTo(sb, t_temp, FILE_ATTRIBUTE_DIRECTORY, t_temp, FILE_ATTRIBUTE_DIRECTORY))
+            PathRelativePathTo(sb, t_temp, FILE_ATTRIBUTE_DIRECTORY, t_temp, FILE_ATTRIBUTE_DIRECTORY)
             t_temp = sb.ToString
 
             SOUND_DIR = ReadFromIni("SoundDir", t_temp)
@@ -538,7 +537,7 @@ Partial Public Class ATarget
             ' nastaveni velikosti sloupcu v tabulce
             For iSloup = 0 To TabZasahy.ColumnCount - 1
                 ' There is one key per column: Col0, Col1, and so on.
-                t_polozkaReg = CStr("Col") & CStr(iSloup)
+                t_polozkaReg = "Col" & CStr(iSloup)
                 iTemp = TabZasahy.Columns.Item(iSloup).Width
                 WriteToIni(t_polozkaReg, iTemp.ToString)
             Next iSloup

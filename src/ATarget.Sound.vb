@@ -19,7 +19,7 @@ Partial Public Class ATarget
                     ReDim Preserve sound_data(sound_length - 1)
                     ' CInt throws for a file longer than the Integer range, and the Catch turns that
                     ' into a Nothing result.
-                    Dim count As Long = Stream.Read(sound_data, 0, CInt(sound_length))
+                    Stream.Read(sound_data, 0, CInt(sound_length))
                     Stream.Close()
                     Return sound_data
                 End Using

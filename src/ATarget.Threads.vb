@@ -231,7 +231,7 @@ Partial Public Class ATarget
                 PREHRAJ = False
                 If (zvuk_pripraven = False) Then
                     zvuk_pripraven = True
-                    PrehrajZvuk(SoundByte, 6)
+                    PrehrajZvuk(SoundByte, sndNoDef Or sndMem)
                     zvuk_pripraven = False
                 End If
             End If

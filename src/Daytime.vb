@@ -241,8 +241,7 @@ Public Class Daytime
         B.wMinute = dt.Minute
         B.wSecond = dt.Second
         B.wMilliseconds = dt.Millisecond
-        Dim result As Integer = SetSystemTime(B)
-        Return result
+        Return SetSystemTime(B)
     End Function
 
 End Class

@@ -17,9 +17,6 @@ Public Class DlgSaveHits
     '''Form des Stammfensters
     Friend MainForm As ATarget
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        Dim oldMDBFile As String = MainForm.SAVE_MDB_FILE
-        Dim oldTxtFile As String = MainForm.SAVE_TXT_FILE
-
         ' The workgroup file, user name and password are stored first. If creating the results
         ' file fails below, the dialog stays open, but these values are already written.
         MainForm.SAVE_MDW_FILE = txtMDWSaveFolder.Text

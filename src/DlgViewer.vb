@@ -777,7 +777,7 @@ Public Class DlgViewer
                     DatumCasStart = CType(MyRow("ActTime"), DateTime)
                     ' Hours are not padded, but minutes and seconds always have two digits, e.g.
                     ' 9:05:07.
-                    ActCasNode = New System.Windows.Forms.TreeNode(CStr(DatumCasStart.Hour.ToString & ":" & DatumCasStart.Minute.ToString("D2") & ":" & DatumCasStart.Second.ToString("D2")))
+                    ActCasNode = New System.Windows.Forms.TreeNode(DatumCasStart.Hour.ToString & ":" & DatumCasStart.Minute.ToString("D2") & ":" & DatumCasStart.Second.ToString("D2"))
                     ' The row ID, not the time, is kept in Tag. NaplnLevyPanelKolo,
                     ' NaplnPravyPanel and the delete code compare it with the ID column.
                     ActCasNode.Tag = MyRow("ID")
@@ -1333,7 +1333,6 @@ dalsikolo:
         Dim KONNECT As OleDbConnection ' spojení s databází
         Dim type_db As Integer
         Dim Jmeno_Tabulky As String
-        Dim Cmd As OleDbCommand
 
 
         Try
@@ -1356,7 +1355,6 @@ dalsikolo:
 
             'spuštěním dataadapteru se volá SQLCommand a spojení s databází
             KONNECT = OpenMdbConnection()
-            Cmd = New OleDbCommand(SQLVyraz, KONNECT)
             adp = New OleDbDataAdapter(SQLVyraz, KONNECT)
             CloseMdbConnection(KONNECT)
             'vytvořím novou tabulku k načtení dataadapterem

@@ -34,9 +34,8 @@ Partial Public Class DlgVolby
     ''' </summary>
     Private Function ValidateIPAddress(ByVal txt As String) As Boolean
         Try
-            Dim ipStr As String = txt
             Dim ipOut As System.Net.IPAddress = Nothing
-            If Not (System.Net.IPAddress.TryParse(ipStr, ipOut)) Then
+            If Not (System.Net.IPAddress.TryParse(txt, ipOut)) Then
                 Throw New Exception(MainForm.LNG.LoadString("IPWrongFormat", "IP adresa nemá správný formát!", MainForm.LANG_ID))
             End If
             Return True
@@ -533,7 +532,7 @@ Partial Public Class DlgVolby
     End Sub
 
     Private Sub btnZasahPachatele_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnZasahZvuk.Click
-        MainForm.PrehrajZvuk(MainForm.SOUND_DIR & "\" & cbZasahPachatele.Text, 1)
+        MainForm.PrehrajZvuk(MainForm.SOUND_DIR & "\" & cbZasahPachatele.Text, sndAsync)
     End Sub
 
     Private Sub Number_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtStredY.Validated, txtStredX.Validated, txtMaxRozmerTerce.Validated, txtHitIs.Validated, txtMDBSaveFolder.Validated

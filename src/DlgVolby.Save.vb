@@ -183,14 +183,14 @@ Partial Public Class DlgVolby
 
         If rbVypnutyZvuk.Checked = True Then
             MainForm.ZVUK_POVOLEN = 0
-            MainForm.WriteToIni("ZvukPovolen", CStr(0))
+            MainForm.WriteToIni("ZvukPovolen", "0")
             MainForm.MenuSoundOn.Checked = False
             MainForm.MenuSoundOff.Checked = True
         End If
 
         If rbZapnutyZvuk.Checked = True Then
             MainForm.ZVUK_POVOLEN = 1
-            MainForm.WriteToIni("ZvukPovolen", CStr(1))
+            MainForm.WriteToIni("ZvukPovolen", "1")
             MainForm.MenuSoundOn.Checked = True
             MainForm.MenuSoundOff.Checked = False
         End If
@@ -257,8 +257,6 @@ Partial Public Class DlgVolby
             MainForm.WriteToIni("ZeptatNaUlozeni", "0")
         End If
 
-        Dim DB_dir_puvodni As String = MainForm.SAVE_MDB_FILE
-        Dim TXT_dir_puvodni As String = MainForm.SAVE_TXT_FILE
         MainForm.SAVE_MDW_FILE = Me.txtMDWSaveFolder.Text
         MainForm.WriteToIni("MdwFile", MainForm.SAVE_MDW_FILE)
         MainForm.SAVE_MDW_NAME = Me.txtMDBJmeno.Text

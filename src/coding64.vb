@@ -10,7 +10,6 @@ Public Class Coding64
         Dim uChar(3) As Object
         Dim outChar(4) As Object
         Base64_Encode = ""
-        sInput = sInput
         ' Each group of three characters becomes four output characters. A missing second or third
         ' character reads as Chr(0) so Asc has a value. Its output positions are set to -1 and
         ' emit nothing, so "Ma" gives "TWE".
@@ -47,7 +46,6 @@ Public Class Coding64
         Dim i As Object
         Dim uChar(4) As Object
         Base64_Decode = ""
-        sInput = sInput
         For i = 1 To Len(sInput) Step 4
             uChar(1) = MimeDecode(Mid(sInput, i, 1))
             uChar(2) = MimeDecode(Mid(sInput, i + 1, 1))
