@@ -244,7 +244,7 @@ Partial Public Class ATarget
 
 #Region " Ulozeni vsech zasahu "
     Private Sub SaveAllHits()
-        Dim tmp As DlgSaveHits = New DlgSaveHits
+        Dim dlg As DlgSaveHits = New DlgSaveHits
         Dim result As DialogResult
         Dim old_cursor As Cursor = Me.Cursor
         Dim i, tmp_ukladat_MDB, tmp_ukladat_TXT As Integer
@@ -255,8 +255,8 @@ Partial Public Class ATarget
             tmp_ukladat_MDB = UkladatMDBData
             tmp_ukladat_TXT = UkladatTXTData
 
-            tmp.MainForm = Me
-            result = tmp.ShowDialog(Me)
+            dlg.MainForm = Me
+            result = dlg.ShowDialog(Me)
 
             If (result = DialogResult.OK) Then
                 'Napred ulozim vsechny a pak ukoncim program
@@ -305,7 +305,7 @@ Partial Public Class ATarget
 
             UkladatMDBData = tmp_ukladat_MDB
             UkladatTXTData = tmp_ukladat_TXT
-            tmp.Dispose()
+            dlg.Dispose()
 
         Catch ex As Exception
             Me.Cursor = old_cursor
